@@ -1,0 +1,21 @@
+Public Class FileDownloader
+    Public Property SourcePath As String
+
+    Public Property DestinationPath As String
+
+    Public Function DownloadFile() As Boolean
+        Dim SourceUrl As Uri
+        Try
+            SourceUrl = New Uri(SourcePath)
+            If IO.File.Exists(DestinationPath) Then
+                'Borramos el archivo anterior si ya existe
+                IO.File.Delete(DestinationPath)
+            End If
+            My.Computer.Network.DownloadFile(SourceUrl, DestinationPath)
+        Catch ex As Exception
+            Return False
+        End Try
+        Return True
+
+    End Function
+End Class
