@@ -29,8 +29,11 @@ Public Class CvsExporter(Of T)
         sw.WriteLine(sb.ToString().Substring(1))
 
         For Each group As T In _data
+            sb.Clear()
             For Each head As String In Headers
+                sb.Append(";" & CStr(GetType(T).GetProperty(head).GetValue(group, Nothing)))
             Next
+            sw.WriteLine(sb.ToString().Substring(1))
         Next
 
         Return sw

@@ -1,4 +1,3 @@
-Namespace Main
 ''' <summary>
 ''' Adds no members of its own; every constructor passes its arguments unchanged to Exception, so
 ''' message, inner exception and serialized state behave as the base class's do.
@@ -51,4 +50,3 @@ Public Class SerializationLicenseFileProblemException
         MyBase.New(info, context)
     End Sub
 End Class
-End Namespace

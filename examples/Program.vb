@@ -1,0 +1,14 @@
+''' <summary>
+''' One short example per library, picked by the first argument: Examples misc
+''' </summary>
+Module Program
+    Function Main(args As String()) As Integer
+        Select Case If(args.Length > 0, args(0).ToLowerInvariant(), "")
+            Case "misc" : MiscExample.Run()
+            Case Else
+                Console.WriteLine("Examples misc")
+                Return 1
+        End Select
+        Return 0
+    End Function
+End Module
