@@ -5,7 +5,7 @@ Imports System.ComponentModel.DataAnnotations
 ''' DataContractSerializer honours DataContract over Serializable, so only the DataMember properties
 ''' travel through the service.
 ''' </summary>
-<Serializable()> <MetadataType(GetType(POCOAuthorizedkeysMetaData))>
+<Serializable()> <MetadataType(GetType(POCOAuthorizedkeys.POCOAuthorizedkeysMetaData))>
 <DataContract()>
 Public Class POCOAuthorizedkeys
 

@@ -5,7 +5,7 @@ Imports System.ComponentModel.DataAnnotations
 ''' Unlike most of these records, this one is not marked Serializable, so only the data contract
 ''' applies.
 ''' </summary>
-<DataContract()> <MetadataType(GetType(POCOBackwardcompatibilityMetaData))>
+<DataContract()> <MetadataType(GetType(POCOBackwardcompatibility.POCOBackwardcompatibilityMetaData))>
 Public Class POCOBackwardcompatibility
 
     <DisplayName("Id")> <DataMember()>

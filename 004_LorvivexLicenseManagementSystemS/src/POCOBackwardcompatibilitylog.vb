@@ -4,7 +4,7 @@ Imports System.ComponentModel.DataAnnotations
 ''' <summary>
 ''' Each entry points to its compatibility record through IdBackwardCompatibility.
 ''' </summary>
-<DataContract()> <MetadataType(GetType(POCOBackwardcompatibilitylogMetaData))>
+<DataContract()> <MetadataType(GetType(POCOBackwardcompatibilitylog.POCOBackwardcompatibilitylogMetaData))>
 Public Class POCOBackwardcompatibilitylog
 
     <DisplayName("Id")> <DataMember()>

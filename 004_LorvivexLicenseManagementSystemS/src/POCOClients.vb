@@ -3,7 +3,7 @@ Imports System.ComponentModel.DataAnnotations
 Imports Lorvivex.LicenseManagementSystem.ServiceLayerContract
 Imports System.Runtime.Serialization
 Imports System.Web.Mvc
-<Serializable()> <MetadataType(GetType(POCOClientsMetaData))>
+<Serializable()> <MetadataType(GetType(POCOClients.POCOClientsMetaData))>
 <DataContract()>
 Public Class POCOClients
     <DisplayName("Id")> <DataMember()>

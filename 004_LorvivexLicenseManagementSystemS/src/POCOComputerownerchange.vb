@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.Runtime.Serialization
 Imports System.ComponentModel.DataAnnotations
 Imports Lorvivex.LicenseManagementSystem.ServiceLayerContract
-<MetadataType(GetType(POCOComputerownerchangeMetaData)), DataContract()>
+<MetadataType(GetType(POCOComputerownerchange.POCOComputerownerchangeMetaData)), DataContract()>
 Public Class POCOComputerownerchange
     <DisplayName("Id"), DataMember()> Public Property Id As Integer
     ''' <summary>

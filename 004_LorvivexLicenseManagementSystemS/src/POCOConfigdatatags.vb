@@ -5,7 +5,7 @@ Imports System.Web.Mvc
 ''' <summary>
 ''' Only DataMember properties are serialized. The metadata class attaches no validation rules.
 ''' </summary>
-<MetadataType(GetType(POCOConfigdatatagsMetaData)), DataContract()> Public Class POCOConfigdatatags
+<MetadataType(GetType(POCOConfigdatatags.POCOConfigdatatagsMetaData)), DataContract()> Public Class POCOConfigdatatags
     <DisplayName("Id"), DataMember()> Public Property Id As Integer
     ''' <summary>
     ''' Nullable, so a tag may belong to no product.

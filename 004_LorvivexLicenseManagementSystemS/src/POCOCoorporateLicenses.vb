@@ -5,7 +5,7 @@ Imports System.Runtime.Serialization
 ''' No validation attributes are attached, so web forms accept any value here, including an empty
 ''' Name.
 ''' </summary>
-<DataContract()><MetadataType(GetType(POCOCoorporateLicensesMetaData))>
+<DataContract()><MetadataType(GetType(POCOCoorporateLicenses.POCOCoorporateLicensesMetaData))>
 Public Class POCOCoorporateLicenses
 
     <DataMember()> <DisplayName("Id")>

@@ -7,7 +7,7 @@ Imports System.ComponentModel
 ''' ones.
 ''' </summary>
 <DataContract()>
-<MetadataType(GetType(POCODisplaylistsviewMetaData))>
+<MetadataType(GetType(POCODisplaylistsview.POCODisplaylistsviewMetaData))>
 Public Class POCODisplaylistsview
 
     <DataMember()> _

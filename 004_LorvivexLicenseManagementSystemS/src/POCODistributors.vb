@@ -10,7 +10,7 @@ Imports Lorvivex.LicenseManagementSystem.Misc.Validation
 ''' </summary>
 <Serializable>
 <DataContract>
-<MetadataType(GetType(POCODistributorsMetaData))>
+<MetadataType(GetType(POCODistributors.POCODistributorsMetaData))>
 Public Class POCODistributors
 
     <DataMember>

@@ -3,7 +3,7 @@ Imports System.ComponentModel.DataAnnotations
 Imports System.Runtime.Serialization
 
 <DataContract>
-<MetadataType(GetType(POCOGenericdatavaluesMetaData))>
+<MetadataType(GetType(POCOGenericdatavalues.POCOGenericdatavaluesMetaData))>
 Public Class POCOGenericdatavalues
     <DisplayName("Id")>
     <DataMember>

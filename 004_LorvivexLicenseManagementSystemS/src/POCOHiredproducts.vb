@@ -5,7 +5,7 @@ Imports System.Web.Mvc
 Imports Lorvivex.LicenseManagementSystem.ServiceLayerContract.Main
 
 <Serializable>
-<MetadataType(GetType(POCOHiredproductsMetaData))>
+<MetadataType(GetType(POCOHiredproducts.POCOHiredproductsMetaData))>
 <DataContract>
 Public Class POCOHiredproducts
     <DataMember>

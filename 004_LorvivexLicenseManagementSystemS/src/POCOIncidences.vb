@@ -7,7 +7,7 @@ Imports System.Web.Mvc
 ''' Only the scalar fields are DataMembers; User, IncidenceType, Status and AttendedAdmin never
 ''' cross WCF.
 ''' </summary>
-<MetadataTypeAttribute(GetType(POCOIncidencesMetaData))> _
+<MetadataTypeAttribute(GetType(POCOIncidences.POCOIncidencesMetaData))> _
 <DataContract()> _
 Public Class POCOIncidences
 #Region "Constructor"

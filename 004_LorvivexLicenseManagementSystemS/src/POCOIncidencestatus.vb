@@ -7,7 +7,7 @@ Imports System.Runtime.Serialization
 ''' to either.
 ''' </summary>
 <DataContract()> _
-<MetadataTypeAttribute(GetType(POCOIncidencestatusMetaData))> _
+<MetadataTypeAttribute(GetType(POCOIncidencestatus.POCOIncidencestatusMetaData))> _
     Public Class POCOIncidencestatus
 
     <DataMember()> _

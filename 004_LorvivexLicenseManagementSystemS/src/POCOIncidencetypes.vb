@@ -7,7 +7,7 @@ Imports System.Runtime.Serialization
 ''' IncidenceType passes validation.
 ''' </summary>
 <DataContract()> _
-<MetadataTypeAttribute(GetType(POCOIncidencetypesMetaData))> _
+<MetadataTypeAttribute(GetType(POCOIncidencetypes.POCOIncidencetypesMetaData))> _
     Public Class POCOIncidencetypes
 
     <DataMember()> _

@@ -9,7 +9,7 @@ Imports Lorvivex.LicenseManagementSystem.MiscellaneousFunctions
 ''' All three ids are serialized; the metadata class adds no validation, so any integer, including
 ''' 0, is accepted.
 ''' </summary>
-<MetadataTypeAttribute(GetType(POCOInformationProfileConfigMetaData))> _
+<MetadataTypeAttribute(GetType(POCOInformationProfileConfig.POCOInformationProfileConfigMetaData))> _
 <DataContract()> _
 Public Class POCOInformationProfileConfig
 

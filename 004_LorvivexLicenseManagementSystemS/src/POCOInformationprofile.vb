@@ -9,7 +9,7 @@ Imports Lorvivex.LicenseManagementSystem.MiscellaneousFunctions
 ''' constructor does not run on a received copy.
 ''' </summary>
 <DataContract()> _
-<MetadataTypeAttribute(GetType(InformationprofileMetaData))> _
+<MetadataTypeAttribute(GetType(POCOInformationprofile.InformationprofileMetaData))> _
 Public Class POCOInformationprofile
 #Region "Constructor"
     Public Sub New()

@@ -3,7 +3,7 @@ Imports System.ComponentModel.DataAnnotations
 Imports System.Runtime.Serialization
 
 <DataContract>
-<MetadataType(GetType(POCOInformationtypesMetaData))>
+<MetadataType(GetType(POCOInformationtypes.POCOInformationtypesMetaData))>
 Public Class POCOInformationtypes
     <DisplayName("Id")>
     <DataMember>

@@ -4,7 +4,7 @@ Imports System.ComponentModel.DataAnnotations
 Imports System.Runtime.Serialization
 Imports Lorvivex.LicenseManagementSystem.MiscellaneousFunctions
 
-<MetadataTypeAttribute(GetType(POCOLicenseclientconfigsMetaData))> _
+<MetadataTypeAttribute(GetType(POCOLicenseclientconfigs.POCOLicenseclientconfigsMetaData))> _
 <DataContract()> _
 Public Class POCOLicenseclientconfigs
 

@@ -6,7 +6,7 @@ Imports System.Runtime.Serialization
 ''' Only properties marked DataMember cross the service boundary. The contract name comes from
 ''' the class name and namespace, so renaming either breaks existing clients.
 ''' </summary>
-<MetadataType(GetType(POCOLicenseconfigsMetaData))> _
+<MetadataType(GetType(POCOLicenseconfigs.POCOLicenseconfigsMetaData))> _
 <DataContract()> _
 Public Class POCOLicenseconfigs
 

@@ -7,7 +7,7 @@ Imports System.Runtime.Serialization
 ''' two day counts lives in the metadata class below.
 ''' </summary>
 <DataContract()> _
-<MetadataType(GetType(POCOLicenseproductconfigsMetaData))> _
+<MetadataType(GetType(POCOLicenseproductconfigs.POCOLicenseproductconfigsMetaData))> _
 Public Class POCOLicenseproductconfigs
 
 #Region "Private Variables"

@@ -8,7 +8,7 @@ Imports Lorvivex.LicenseManagementSystem.MiscellaneousFunctions
 ''' Every property is a DataMember; the metadata class holds no attributes, so no field is
 ''' validated, not even CounterKey.
 ''' </summary>
-<MetadataTypeAttribute(GetType(POCOLicensesMetaData))> _
+<MetadataTypeAttribute(GetType(POCOLicenses.POCOLicensesMetaData))> _
 <DataContract()> _
 Public Class POCOLicenses
 

@@ -7,7 +7,7 @@ Imports Lorvivex.LicenseManagementSystem.MiscellaneousFunctions
 ''' <summary>
 ''' Both fields serialize; with no attributes in the metadata class, LicenseType may be empty.
 ''' </summary>
-<MetadataTypeAttribute(GetType(POCOLicensetypesMetaData))> _
+<MetadataTypeAttribute(GetType(POCOLicensetypes.POCOLicensetypesMetaData))> _
 <DataContract()> _
 Public Class POCOLicensetypes
 

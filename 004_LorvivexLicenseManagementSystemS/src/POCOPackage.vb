@@ -10,7 +10,7 @@ Imports Lorvivex.LicenseManagementSystem.ServiceLayerContract.Main
 ''' </summary>
 <DataContract()> _
 <Serializable()> _
-<MetadataType(GetType(POCOPackageMetaData))> _
+<MetadataType(GetType(POCOPackage.POCOPackageMetaData))> _
 Public Class POCOPackage
 
 #Region " Private variables "

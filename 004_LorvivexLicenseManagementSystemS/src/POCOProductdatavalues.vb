@@ -7,7 +7,7 @@ Imports System.Runtime.Serialization
 ''' Nothing and "" pass.
 ''' </summary>
 <DataContract()> _
-<MetadataType(GetType(POCOProductdatavaluesMetaData))> _
+<MetadataType(GetType(POCOProductdatavalues.POCOProductdatavaluesMetaData))> _
 Public Class POCOProductdatavalues
 
 #Region "Private Variables"

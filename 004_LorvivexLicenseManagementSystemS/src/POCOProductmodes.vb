@@ -7,7 +7,7 @@ Imports System.Runtime.Serialization
 ''' either one changes the contract.
 ''' </summary>
 <DataContract()> _
-<MetadataType(GetType(POCOProductmodesMetaData))> _
+<MetadataType(GetType(POCOProductmodes.POCOProductmodesMetaData))> _
 Public Class POCOProductmodes
 
 #Region "Private Variables"

@@ -6,7 +6,7 @@ Imports System.Runtime.Serialization
 ''' Only Id, Product and Description form the data contract. The determinant fields stay in the
 ''' process that set them.
 ''' </summary>
-<MetadataType(GetType(POCOProductsMetaData))> _
+<MetadataType(GetType(POCOProducts.POCOProductsMetaData))> _
 <DataContract()> _
 Public Class POCOProducts
 

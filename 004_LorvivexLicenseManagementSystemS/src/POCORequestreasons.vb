@@ -5,7 +5,7 @@ Imports System.Runtime.Serialization
 ''' <summary>
 ''' Both properties are DataMembers, so renaming either one changes the wire contract.
 ''' </summary>
-<MetadataType(GetType(POCORequestreasonsMetaData))> _
+<MetadataType(GetType(POCORequestreasons.POCORequestreasonsMetaData))> _
 <DataContract()> _
 Public Class POCORequestreasons
 

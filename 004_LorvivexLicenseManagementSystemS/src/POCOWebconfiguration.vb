@@ -2,7 +2,7 @@ Imports System.Runtime.Serialization
 Imports System.ComponentModel.DataAnnotations
 Imports System.ComponentModel
 
-<MetadataType(GetType(POCOWebconfigurationMetaData))>
+<MetadataType(GetType(POCOWebconfiguration.POCOWebconfigurationMetaData))>
 <DataContract()>
 Public Class POCOWebconfiguration
 

@@ -2,7 +2,7 @@ Imports System.Runtime.Serialization
 Imports System.ComponentModel.DataAnnotations
 Imports System.ComponentModel
 
-<DataContract()> <MetadataType(GetType(POCOlicenseconfigbyclientviewMetaData))>
+<DataContract()> <MetadataType(GetType(POCOlicenseconfigbyclientview.POCOlicenseconfigbyclientviewMetaData))>
 Public Class POCOlicenseconfigbyclientview
       <DataMember()> <DisplayName("Id")>  _
           Public Property Id As System.Int32

@@ -6,7 +6,7 @@ Imports System.ComponentModel
 ''' DataMember sets no Name, so each property name is also its wire name; renaming one breaks
 ''' clients already built against it.
 ''' </summary>
-<MetadataType(GetType(versionproductmodesMetaData))>
+<MetadataType(GetType(POCOversionproductmodes.versionproductmodesMetaData))>
 <DataContract()> _
 Public Class POCOversionproductmodes
       <DataMember()> _
