@@ -1,12 +1,13 @@
 ''' <summary>
-''' One short example per library, picked by the first argument: Examples misc
+''' One short example per library, picked by the first argument: Examples misc|proxy
 ''' </summary>
 Module Program
     Function Main(args As String()) As Integer
         Select Case If(args.Length > 0, args(0).ToLowerInvariant(), "")
             Case "misc" : MiscExample.Run()
+            Case "proxy" : ProxyExample.Run()
             Case Else
-                Console.WriteLine("Examples misc")
+                Console.WriteLine("Examples misc|proxy")
                 Return 1
         End Select
         Return 0
