@@ -35,7 +35,8 @@ Public Class Parser
         Dim parts As String() = flatCommand.Split(New Char() {" "c})
         ' Removes the command name so that splitting on "-" yields only its options.
         flatCommand = flatCommand.Replace(parts(0), String.Empty)
-        Dim myCOmmand As BaseCommand = CommandFactory.GetCommand(parts(0))
+        ' An unknown name gets a command that carries it, so that its validation reports it.
+        Dim myCOmmand As BaseCommand = If(CommandFactory.GetCommand(parts(0)), CommandFactory.GetCommand("Help"))
         myCOmmand.CommandName = parts(0)
         Dim rawOptions As String() = flatCommand.Split(New Char() {"-"c})
 

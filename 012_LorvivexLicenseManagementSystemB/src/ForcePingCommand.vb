@@ -11,7 +11,8 @@ Public Class ForcePingCommand
     Inherits BaseCommand
 
     Public Sub New()
-
+        Me.CommandName = "ForcePing"
+        Me.MinOptions = 0
     End Sub
 
     Public Overrides Function Execute() As Boolean

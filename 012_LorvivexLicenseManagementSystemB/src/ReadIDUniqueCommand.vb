@@ -7,6 +7,10 @@ Imports Lorvivex.LicenseManagementSystem.Misc.Main
 Public Class ReadIDUniqueCommand
     Inherits BaseCommand
 
+    Public Sub New()
+        Me.CommandName = "CheckIdPC"
+        Me.MinOptions = 0
+    End Sub
 
     Public Overrides Function Execute() As Boolean
         Dim extractor As New SysInfoExtractor
