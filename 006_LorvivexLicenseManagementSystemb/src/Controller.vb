@@ -40,11 +40,11 @@ Public Class Controller
     End Sub
 #End Region
 
-    Public Function DoWork(config As ServiceLayerContract.AgentServiceConfiguration) As Boolean
+    Public Function DoWork(config As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.AgentServiceConfiguration) As Boolean
 
         Dim ws As New ServiceFactory
-        Dim newConfiguration As ServiceLayerContract.AgentServiceConfiguration
-        Dim myCurrentInfo As ServiceLayerContract.Contracts.Ping
+        Dim newConfiguration As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.AgentServiceConfiguration
+        Dim myCurrentInfo As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.Ping
         Dim returnVal As Boolean = True
         Dim webservice As IMasterLicensesWebservice = Nothing
         Try
@@ -66,9 +66,8 @@ Public Class Controller
         ws.CloseAndDispose(webservice)
 
         Try
-            ' The update attempt runs even after a failed ping, and its result becomes the value
-            ' DoWork returns.
-            returnVal = _AgentUpdater.TryUpdate()
+            ' The update attempt runs even after a failed ping; DoWork returns False when either failed.
+            returnVal = _AgentUpdater.TryUpdate() AndAlso returnVal
         Catch ex As Exception
             returnVal = False
         End Try
@@ -78,10 +77,10 @@ Public Class Controller
     End Function
 
 
-    Public Function LoadConfiguration() As ServiceLayerContract.AgentServiceConfiguration
+    Public Function LoadConfiguration() As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.AgentServiceConfiguration
         Return Actions.LoadConfiguration
     End Function
-    Private Sub ProcessNewConfiguration(myNewConfiguration As ServiceLayerContract.AgentServiceConfiguration)
+    Private Sub ProcessNewConfiguration(myNewConfiguration As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.AgentServiceConfiguration)
         CommandsExecuter.ExecuteCommands(myNewConfiguration._CurrentProfile._ExecuteActions.ToList)
     End Sub
 
@@ -118,10 +117,10 @@ Public Class Controller
     End Function
 
 
-    Private Function GetActualPingInformation(config As ServiceLayerContract.AgentServiceConfiguration) As ServiceLayerContract.Contracts.Ping
+    Private Function GetActualPingInformation(config As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.AgentServiceConfiguration) As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.Ping
 
         'Create the ping without the certificate for now
-        Dim ping As New ServiceLayerContract.Contracts.Ping
+        Dim ping As New ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.Ping
         ' Last index, not a count; an empty list gives -1, so both arrays become empty and the
         ' loop does not run.
         Dim length = (config._CurrentProfile._RequiredInformation.Length - 1)
