@@ -1,13 +1,14 @@
 ''' <summary>
-''' One short example per library, picked by the first argument: Examples misc|proxy
+''' One short example per library, picked by the first argument: Examples misc|proxy|agent
 ''' </summary>
 Module Program
     Function Main(args As String()) As Integer
         Select Case If(args.Length > 0, args(0).ToLowerInvariant(), "")
             Case "misc" : MiscExample.Run()
             Case "proxy" : ProxyExample.Run()
+            Case "agent" : AgentExample.Run()
             Case Else
-                Console.WriteLine("Examples misc|proxy")
+                Console.WriteLine("Examples misc|proxy|agent")
                 Return 1
         End Select
         Return 0
