@@ -1,5 +1,5 @@
 ''' <summary>
-''' One short example per library, picked by the first argument: Examples misc|proxy|agent
+''' One short example per library, picked by the first argument: Examples misc|proxy|agent|brireza
 ''' </summary>
 Module Program
     Function Main(args As String()) As Integer
@@ -7,8 +7,9 @@ Module Program
             Case "misc" : MiscExample.Run()
             Case "proxy" : ProxyExample.Run()
             Case "agent" : AgentExample.Run()
+            Case "brireza" : BrireZaExample.Run(args(1), args(2))
             Case Else
-                Console.WriteLine("Examples misc|proxy|agent")
+                Console.WriteLine("Examples misc|proxy|agent|brireza")
                 Return 1
         End Select
         Return 0

@@ -68,6 +68,12 @@ Public Class SysInfoExtractorTests
             If value = SysInfoEnum.HDInfo Then
                 Assert.Matches("^\d+ Mb / \d+ Mb$", extractor.GetSysInfo(value))
                 Continue For
+            ElseIf value = SysInfoEnum.DeleteUserFile OrElse value = SysInfoEnum.DeleteDistributorFile Then
+                Dim file = IO.Path.Combine(LicensesFolder("APPDATA"), If(value = SysInfoEnum.DeleteUserFile, "Client.bin", "Distributor.bin"))
+                IO.File.WriteAllText(file, "x")
+                Assert.EndsWith(IO.Path.GetFileName(file), extractor.GetSysInfo(value))
+                Assert.False(IO.File.Exists(file))
+                Continue For
             End If
             Dim name = If(members.ContainsKey(value.ToString()), members(value.ToString()), value.ToString())
             Assert.Equal(CStr(CallByName(extractor, name, CallType.Method)), extractor.GetSysInfo(value))

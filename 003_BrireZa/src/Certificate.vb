@@ -31,7 +31,8 @@ Public Class Certificate
 
             Dim aName As String = Nothing
             'A Pkcs12Store object containing the .PFX file
-            Dim store As New Pkcs12Store(New IO.FileStream(sPath, FileMode.Open, FileAccess.Read), sPassword.ToCharArray())
+            Dim store As Pkcs12Store = New Pkcs12StoreBuilder().Build()
+            store.Load(New FileStream(sPath, FileMode.Open, FileAccess.Read), sPassword.ToCharArray())
 
             'Loop through the Aliases until we find the right one that contains a private key
             Dim enumerator As System.Collections.IEnumerator = store.Aliases.GetEnumerator

@@ -276,11 +276,9 @@ Public Class ComClass1
         meta.Creator = "Jane Doe"
 
         ' Signing happens only after all paths and the password are resolved. DocumentoFirmado is
-        ' raised only if SignPdf returns without throwing.
+        ' raised only when the signature was made.
         PdfSignE = New PdfSigner(CertificatePath, CertificatePassword, meta)
-        PdfSignE.SignPdf(FileNameIn, FileNameOut)
-
-        RaiseEvent DocumentoFirmado()
+        If PdfSignE.SignPdf(FileNameIn, FileNameOut) Then RaiseEvent DocumentoFirmado()
 
     End Sub
 
@@ -382,8 +380,8 @@ Public Class ComClass1
         End If
 
         llave = Registry.CurrentUser.OpenSubKey("Software\Fujitsu\FTIP\Filter\Endorser\Setting", True)
-        Xoff = llave.GetValue("XOffSet")
-        Yoff = llave.GetValue("YOffSet")
+        Xoff = llave.GetValue("XOffset")
+        Yoff = llave.GetValue("YOffset")
         Count = llave.GetValue("InitCount")
         Mode = llave.GetValue("CntMode")
         Incr = llave.GetValue("CntStep")
@@ -457,7 +455,7 @@ Public Class ComClass1
         ' The endorser settings are written to both the INI files and this registry key, and the
         ' string is also stored here under "String".
         llave = Registry.CurrentUser.OpenSubKey("Software\Fujitsu\FTIP\Filter\Endorser\Setting", True)
-        llave.SetValue("XOffset", Xoff, RegistryValueKind.String)
+        llave.SetValue("XOffset", CStr(Xoff), RegistryValueKind.String)
         llave.SetValue("YOffset", Yoff)
         llave.SetValue("InitCount", Count, RegistryValueKind.DWord)
         llave.SetValue("CntMode", Mode, RegistryValueKind.DWord)

@@ -4,7 +4,7 @@ Imports iTextSharp.text.xml.xmp
 ''' packet.
 ''' </summary>
 Public Class PdfMetaData
-    Protected info As New Hashtable()
+    Protected info As New System.util.NullValueDictionary(Of String, String)()
     ''' <summary>
     ''' Seeds all six keys with "" so the getters never return Nothing from a missing key.
     ''' </summary>
@@ -67,7 +67,7 @@ Public Class PdfMetaData
     ''' <summary>
     ''' Returns the live table, not a copy, so changes made through it change this object.
     ''' </summary>
-    Public ReadOnly Property MetaData() As Hashtable
+    Public ReadOnly Property MetaData() As System.util.INullValueDictionary(Of String, String)
         Get
             Return info
         End Get

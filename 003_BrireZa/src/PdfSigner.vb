@@ -1,6 +1,5 @@
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
-Imports Org.BouncyCastle.Crypto
 
 ''' <summary>
 ''' Errors are reported through sLastError and a False result, not by throwing.
@@ -85,7 +84,7 @@ Public Class PdfSigner
             Dim oSignatureAppearance As PdfSignatureAppearance = oPdfStamper.SignatureAppearance
             oSignatureAppearance.CertificationLevel = Certification
             ' WINCER_SIGNED selects the Windows certificate signature handler. No CRLs are passed.
-            oSignatureAppearance.SetCrypto(certificate.akp, certificate.chain, Nothing, PdfSignatureAppearance.WINCER_SIGNED)
+            oSignatureAppearance.SetCrypto(certificate.akp, certificate.chain, Nothing, PdfSignatureAppearance.WincerSigned)
 
             'set sgnature Meta Data
             oSignatureAppearance.Reason = SignatureMetaData.sReason
@@ -99,7 +98,7 @@ Public Class PdfSigner
                     Return False
                 End If
                 Dim oImageBitmap As System.Drawing.Image = System.Drawing.Image.FromFile(sSigImageFile)
-                oSignatureAppearance.Image = Image.GetInstance(oImageBitmap, oImageBitmap.RawFormat)
+                oSignatureAppearance.Image = Image.GetInstance(sSigImageFile)
                 sigImageWidth = oImageBitmap.Width
                 sigImageHeight = oImageBitmap.Height
             End If
@@ -111,7 +110,10 @@ Public Class PdfSigner
                 oSignatureAppearance.SetVisibleSignature(New Rectangle(100, 100, 100 + sigImageWidth, 100 + sigImageHeight), 1, Nothing)
             End If
 
-            ' The signature is only computed and written when the stamper closes in Finally.
+            ' The signature is computed and written when the stamper closes; a failure there is a failed signature.
+            oPdfStamper.Close()
+            oPdfStamper = Nothing
+            oFileStream.Close()
             Return True
         Catch ex As Exception
             sLastError = ex.Message
