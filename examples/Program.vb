@@ -1,5 +1,5 @@
 ''' <summary>
-''' One short example per library, picked by the first argument: Examples misc|proxy|agent|brireza
+''' One short example per library, picked by the first argument: Examples misc|proxy|agent|brireza|usebrireza
 ''' </summary>
 Module Program
     Function Main(args As String()) As Integer
@@ -8,8 +8,9 @@ Module Program
             Case "proxy" : ProxyExample.Run()
             Case "agent" : AgentExample.Run()
             Case "brireza" : BrireZaExample.Run(args(1), args(2))
+            Case "usebrireza" : UseBrireZaExample.Run()
             Case Else
-                Console.WriteLine("Examples misc|proxy|agent|brireza")
+                Console.WriteLine("Examples misc|proxy|agent|brireza|usebrireza")
                 Return 1
         End Select
         Return 0

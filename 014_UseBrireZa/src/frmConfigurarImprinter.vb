@@ -405,11 +405,11 @@ Public Class FrmConfigurarImprinter
         Dim strArchexec As String
         Dim strCadena As String
         strCadena = ""
-        ' Returns an empty string when ExecutablePath is empty or reading it throws.
+        ' ObmezaImprinter.ini in the program's folder; an empty string when ExecutablePath is empty or reading it throws.
         Try
-            strArchexec = System.Windows.Forms.Application.ExecutablePath
+            strArchexec = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath)
             If Not String.IsNullOrEmpty(strArchexec) Then
-                If strArchexec.Last() = "\" Then
+                If strArchexec.Last() <> "\" Then
                     strArchexec &= "\"
                 End If
                 strCadena = strArchexec & "ObmezaImprinter.ini"
