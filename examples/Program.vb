@@ -1,5 +1,5 @@
 ''' <summary>
-''' One short example per library, picked by the first argument: Examples misc|proxy|agent|brireza|usebrireza
+''' One short example per library, picked by the first argument: Examples misc|proxy|agent|brireza|usebrireza|lorrora
 ''' </summary>
 Module Program
     Function Main(args As String()) As Integer
@@ -9,8 +9,9 @@ Module Program
             Case "agent" : AgentExample.Run()
             Case "brireza" : BrireZaExample.Run(args(1), args(2))
             Case "usebrireza" : UseBrireZaExample.Run()
+            Case "lorrora" : LorroRaExample.Run(args(1))
             Case Else
-                Console.WriteLine("Examples misc|proxy|agent|brireza|usebrireza")
+                Console.WriteLine("Examples misc|proxy|agent|brireza|usebrireza|lorrora")
                 Return 1
         End Select
         Return 0

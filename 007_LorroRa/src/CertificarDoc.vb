@@ -261,7 +261,7 @@ Public Class CertificarDoc
                 Dim DatosCertificado As Byte()
                 Try
                     'Open the file
-                    fichero = New FileStream(rutCertificado, FileMode.OpenOrCreate)
+                    fichero = New FileStream(rutCertificado, FileMode.Create)
                     'get the data from the certificate in bytes
                     DatosCertificado = nuevoCertificado.Export(X509ContentType.Pfx)
                     'write to the file.

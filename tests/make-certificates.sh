@@ -1,0 +1,45 @@
+#!/usr/bin/env bash
+# Test certificates in Mono's store under $HOME: a CA that Mono trusts, a signing and encryption certificate
+# (serial 1234, with its private key) and an expired one (serial 1235). Files stay in the folder $1.
+set -euo pipefail
+cd "$1"
+mono_certs="$HOME/.config/.mono"
+rm -rf "$mono_certs" ca.db* serial
+touch ca.db && echo 1234 > serial
+cat > ca.cnf <<'CNF'
+[ca]
+default_ca = ca_default
+[ca_default]
+database = ca.db
+new_certs_dir = .
+serial = serial
+default_md = sha256
+policy = any
+copy_extensions = none
+[any]
+commonName = supplied
+[ca_ext]
+basicConstraints = critical,CA:true
+keyUsage = critical,keyCertSign,cRLSign
+subjectKeyIdentifier = hash
+[leaf_ext]
+basicConstraints = CA:false
+keyUsage = critical,digitalSignature,nonRepudiation,keyEncipherment,dataEncipherment
+authorityKeyIdentifier = keyid
+CNF
+openssl req -x509 -newkey rsa:2048 -nodes -keyout ca.key -out ca.pem -subj "/CN=CA de prueba" -days 3650 \
+  -config <(cat /etc/ssl/openssl.cnf ca.cnf) -extensions ca_ext 2>/dev/null
+for name in firmante caducado; do
+  openssl req -newkey rsa:2048 -nodes -keyout $name.key -out $name.csr -subj "/CN=$name" 2>/dev/null
+done
+openssl ca -batch -config ca.cnf -extensions leaf_ext -cert ca.pem -keyfile ca.key -in firmante.csr -out firmante.pem -days 365 2>/dev/null
+openssl ca -batch -config ca.cnf -extensions leaf_ext -cert ca.pem -keyfile ca.key -in caducado.csr -out caducado.pem \
+  -startdate 20200101000000Z -enddate 20210101000000Z 2>/dev/null
+openssl pkcs12 -export -inkey firmante.key -in firmante.pem -out firmante.pfx -passout pass:clave \
+  -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1
+openssl x509 -in caducado.pem -outform der -out caducado.cer
+certmgr -add -c -p clave My firmante.pfx >/dev/null
+certmgr -add -c My caducado.cer >/dev/null
+ln -s My "$mono_certs/certs/MY"
+mkdir -p "$mono_certs/new-certs/Trust"
+cp ca.pem "$mono_certs/new-certs/Trust/$(openssl x509 -hash -noout -in ca.pem).0"
