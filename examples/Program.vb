@@ -1,5 +1,5 @@
 ''' <summary>
-''' One short example per library, picked by the first argument: Examples misc|proxy|agent|brireza|usebrireza|lorrora
+''' One short example per library, picked by the first argument: Examples misc|proxy|agent|brireza|usebrireza|lorrora|calvora
 ''' </summary>
 Module Program
     Function Main(args As String()) As Integer
@@ -10,8 +10,9 @@ Module Program
             Case "brireza" : BrireZaExample.Run(args(1), args(2))
             Case "usebrireza" : UseBrireZaExample.Run()
             Case "lorrora" : LorroRaExample.Run(args(1))
+            Case "calvora" : CalvoRaExample.Run(args(1), CInt(args(2)))
             Case Else
-                Console.WriteLine("Examples misc|proxy|agent|brireza|usebrireza|lorrora")
+                Console.WriteLine("Examples misc|proxy|agent|brireza|usebrireza|lorrora|calvora")
                 Return 1
         End Select
         Return 0
