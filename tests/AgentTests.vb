@@ -24,28 +24,6 @@ Public Class AgentTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' Runs the answer on the open frmClient as soon as the dialog waits for input.
-    ''' </summary>
-    Private Shared Function Answering(ByVal answer As Action(Of Form), ByVal [call] As Func(Of Object)) As Object
-        Dim handler As EventHandler = Sub(sender, e)
-                                          Dim dialog = Application.OpenForms.OfType(Of frmClient)().FirstOrDefault()
-                                          If dialog Is Nothing OrElse Not dialog.Visible Then Return
-                                          RemoveHandler Application.Idle, handler
-                                          answer(dialog)
-                                      End Sub
-        AddHandler Application.Idle, handler
-        Try
-            Return [call]()
-        Finally
-            RemoveHandler Application.Idle, handler
-        End Try
-    End Function
-
-    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True).Single(), T)
-    End Function
-
     <Fact>
     Public Sub TheWrapperListsTheAgentsFunctionsAndRefusesOthers()
         Dim wrapper As New AgentWrapper20()
@@ -78,7 +56,7 @@ Public Class AgentTests
     <Fact>
     Public Sub MainRequestAgentSendsTheDialogsAnswersAndReturnsTheRefusal()
         Dim wrapper As New AgentWrapper20()
-        Dim answer = Answering(Sub(dialog)
+        Dim answer = Answering(Of frmClient)(Sub(dialog)
                                    Assert.Equal("Gestor", Find(Of Label)(dialog, "lblProgramName").Text)
                                    Find(Of TextBox)(dialog, "TxtUserName").Text = " cliente1 "
                                    Find(Of TextBox)(dialog, "TxtPassword").Text = "secreto"
@@ -96,7 +74,7 @@ Public Class AgentTests
         Assert.Equal(Environment.MachineName, request.ComputerName)
         Assert.Equal(Environment.UserName, request.ComputerUserName)
 
-        answer = Answering(Sub(dialog)
+        answer = Answering(Of frmClient)(Sub(dialog)
                                Find(Of CheckBox)(dialog, "ChkAuthKey").Checked = True
                                Find(Of TextBox)(dialog, "txtProductKey").Text = "AB-12-CD"
                                Find(Of Button)(dialog, "CmdOk").PerformClick()
@@ -106,7 +84,7 @@ Public Class AgentTests
         Assert.Equal("AB12CD", request.AuthKey)
         Assert.False(answer.HasBeenAcepted)
 
-        Assert.Null(Answering(Sub(dialog) dialog.Close(), Function() wrapper.InvokeFunction("MainRequestAgent", {"Gestor", "12", "2", "1"})))
+        Assert.Null(Answering(Of frmClient)(Sub(dialog) dialog.Close(), Function() wrapper.InvokeFunction("MainRequestAgent", {"Gestor", "12", "2", "1"})))
     End Sub
 
     <Fact>

@@ -21,26 +21,11 @@ Public Class UseBrireZaTests
         File.Delete(_ImprinterIni)
     End Sub
 
-    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True).Single(), T)
-    End Function
-
     Private Function Configure(ByVal answer As Action(Of Form)) As Boolean
-        Dim handler As EventHandler = Sub(sender, e)
-                                          Dim dialog = Application.OpenForms.OfType(Of FrmConfigurarImprinter)().FirstOrDefault()
-                                          If dialog Is Nothing OrElse Not dialog.Visible Then Return
-                                          RemoveHandler Application.Idle, handler
-                                          answer(dialog)
-                                      End Sub
-        AddHandler Application.Idle, handler
-        Try
-            Dim message = ""
-            Dim result = _Imprinter.AbrirConfiguradorImprinterObmeza(message)
-            Assert.Equal("", message)
-            Return result
-        Finally
-            RemoveHandler Application.Idle, handler
-        End Try
+        Dim message = ""
+        Dim result = CBool(Answering(Of FrmConfigurarImprinter)(answer, Function() _Imprinter.AbrirConfiguradorImprinterObmeza(message)))
+        Assert.Equal("", message)
+        Return result
     End Function
 
     Private Shared Function Setting(ByVal name As String) As Object
