@@ -150,3 +150,24 @@ Public Class ControllerTests
         Assert.Throws(Of ArgumentOutOfRangeException)(Function() controller.RandomNumber(10, 5))
     End Sub
 End Class
+
+<Collection("LicenseServer")>
+Public Class PingServiceTimerTests
+    Private Shared Sub Tick(ByVal service As obmezaPingService, ByVal config As Proxy.ServiceLayerContract.AgentServiceConfiguration)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(obmezaPingService).GetField("_Config", flags).SetValue(service, config)
+        GetType(obmezaPingService).GetMethod("OnTimedEvent", flags).Invoke(service, Nothing)
+    End Sub
+
+    <Fact>
+    Public Sub LastPingAndLapseDecideWhetherThereIsWork()
+        Dim log = Path.GetTempFileName()
+        Dim config As New Proxy.ServiceLayerContract.AgentServiceConfiguration With {._DoLog = True, ._LogFilePath = log, ._Lapse = 2,
+            ._LastPing = Date.Today.AddDays(-1), ._Retries = 0}
+        Tick(New obmezaPingService(), config)
+        Assert.Contains("No hay acciones planificadas", File.ReadAllText(log))
+        config._LastPing = Date.Today.AddDays(-2)
+        Tick(New obmezaPingService(), config)
+        Assert.Contains("Máximos reintentos alcanzados", File.ReadAllText(log))
+    End Sub
+End Class
