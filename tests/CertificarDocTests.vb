@@ -111,6 +111,23 @@ Public Class CertificarDocTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyStoreHasNothingToPick()
+        Dim store = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".config", ".mono", "certs", "My")
+        Dim aside = Path.Combine(_Certificates.Folder, "aside")
+        Directory.Move(store, aside)
+        Directory.CreateDirectory(store)
+        Try
+            Dim serial = ""
+            Assert.Equal(1, _Doc.SeleccionarCertificado(serial))
+            Assert.Equal("El almacén de certificados está vacío", _Doc.UltimoError())
+            Assert.Equal(1, _Doc.ExportarCertificado(Path.Combine(_Certificates.Folder, "exportado.pfx")))
+        Finally
+            Directory.Delete(store)
+            Directory.Move(aside, store)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ThePickerIsNotHereAndErrorCodesHaveTheirTexts()
         Dim serial = ""
         Assert.Equal(500, _Doc.SeleccionarCertificado(serial))
