@@ -13,13 +13,22 @@ Public Module Commander
     Public Const AgentKey As String = "Software\Lorvivex\Agente de Licencias Lorvivex"
 
     Public Function Run(ByVal commandLine As String, Optional ByRef result As Boolean = False) As String
+        Dim executed As Boolean
+        Dim output = Captured(Sub()
+                                  For Each parsed In New Parser("ObmezaCommander.exe " & commandLine, {"ObmezaCommander.exe"}).ParseCommandLine()
+                                      executed = parsed.Execute()
+                                  Next
+                              End Sub)
+        result = executed
+        Return output
+    End Function
+
+    Public Function Captured(ByVal action As Action) As String
         Dim output As New StringWriter()
         Dim console = System.Console.Out
         System.Console.SetOut(output)
         Try
-            For Each parsed In New Parser("ObmezaCommander.exe " & commandLine, {"ObmezaCommander.exe"}).ParseCommandLine()
-                result = parsed.Execute()
-            Next
+            action()
         Finally
             System.Console.SetOut(console)
         End Try

@@ -99,16 +99,9 @@ Public Class PingServiceTests
         Dim client = Path.Combine(LicensesFolder("ALLUSERSPROFILE"), "Client.bin")
         File.WriteAllText(client, "x")
         Dim actions = {"XYZ", "DCF", "ID"}.Select(Function(c) New Proxy.ServiceLayerContract.Contracts.AgentServiceAction With {._ActionCommand = c}).ToList()
-        Dim output As New StringWriter()
-        Dim console = System.Console.Out
-        System.Console.SetOut(output)
-        Try
-            Call New CommandsExecuter().ExecuteCommands(actions)
-        Finally
-            System.Console.SetOut(console)
-        End Try
+        Dim output = Captured(Sub() Call New CommandsExecuter().ExecuteCommands(actions))
         Assert.False(File.Exists(client))
-        Assert.Contains(New SysInfoExtractor().IdUniqueComputer(), output.ToString())
+        Assert.Contains(New SysInfoExtractor().IdUniqueComputer(), output)
     End Sub
 
     <Fact>

@@ -35,9 +35,6 @@ Public Class AxFiScn
     Public ReadOnly Property ErrorCode As Integer
     Public ReadOnly Property TwainDS As String = ""
 
-    ''' <summary>The capabilities set during the last scan, as (capability, value).</summary>
-    Public ReadOnly Property Capabilities As New Dictionary(Of Integer, Integer)
-
     Public Sub BeginInit() Implements ISupportInitialize.BeginInit
     End Sub
 
@@ -51,13 +48,11 @@ Public Class AxFiScn
     End Function
 
     Public Function SetCapability(ByVal capability As Integer, ByVal itemType As Integer, ByVal value As Integer) As Integer
-        Capabilities(capability) = value
         Return 0
     End Function
 
     ''' <summary>0: scanned. Writes FileName & "001.pdf".</summary>
     Public Function StartScan(ByVal hWnd As Integer) As Integer
-        Capabilities.Clear()
         RaiseEvent NegotiateCapabilities()
         Dim document As New Document(PageSize.A4)
         Using output As New IO.FileStream(FileName & "001.pdf", IO.FileMode.Create)

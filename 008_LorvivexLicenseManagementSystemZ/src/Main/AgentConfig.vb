@@ -55,7 +55,7 @@ Public Class AgentConfig
         Try
             Dim newest = ClientFilePathList.Where(Function(p) File.Exists(p)).OrderByDescending(Function(p) File.GetLastWriteTime(p)).FirstOrDefault()
             If newest Is Nothing Then Return Nothing
-            Return New Serializer().BinaryDeserializeFromStream(Of DataClient)(New MemoryStream(File.ReadAllBytes(newest)))
+            Return New Serializer().BinaryDeserializeFromByteArray(Of DataClient)(File.ReadAllBytes(newest))
         Catch
             Return Nothing
         End Try
