@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Security.Cryptography.Pkcs
 Imports System.Security.Cryptography.X509Certificates
 Imports Xunit
 Imports LorroRa
@@ -94,20 +93,12 @@ Public Class CertificarDocTests
     <Fact>
     Public Sub EncriptarDatosEnvelopesForTheCertificatesKey()
         Dim encrypted As Byte() = Nothing
-        Assert.Equal(0, _Doc.EncriptarDatos("1234", _Data, encrypted))
-        Dim envelope As New EnvelopedCms()
-        envelope.Decode(encrypted)
-        Dim store As New X509Store(StoreName.My, StoreLocation.CurrentUser)
-        store.Open(OpenFlags.ReadOnly)
-        envelope.Decrypt(envelope.RecipientInfos(0), store.Certificates.Find(X509FindType.FindBySerialNumber, "1234", False))
-        Assert.Equal(_Data, envelope.ContentInfo.Content)
-        Assert.Equal(2, _Doc.EncriptarDatos("1235", _Data, encrypted))
-
-        ' Mono's X509Store empties the certificates it handed out when it is disposed, so Decrypt(RecipientInfo)
-        ' never finds the recipient in the store here.
         Dim decrypted As Byte() = Nothing
-        Assert.Equal(500, _Doc.DesEncriptarDatos(encrypted, decrypted))
-        Assert.Contains("recipient", _Doc.CasoError(500))
+        Assert.Equal(0, _Doc.EncriptarDatos("1234", _Data, encrypted))
+        Assert.Equal(0, _Doc.DesEncriptarDatos(encrypted, decrypted))
+        Assert.Equal(_Data, decrypted)
+        Assert.Equal(2, _Doc.EncriptarDatos("1235", _Data, encrypted))
+        Assert.Equal(500, _Doc.DesEncriptarDatos(_Data, decrypted))
     End Sub
 
     <Fact>

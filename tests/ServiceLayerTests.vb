@@ -89,6 +89,17 @@ Public Class SysInfoExtractorTests
         Assert.Equal(id, New SysInfoExtractor().IdUniqueComputer())
         Assert.Equal(New HashCalculator().CalculateStringHashSHA512(extractor.HDSerialNumber() & extractor.MBSerialNumber() &
             extractor.GetInstallationDate().Substring(Environment.OSVersion.VersionString.Length + 1)), id)
+
+        ' The ping service, /ID and the licence check may run under other languages: the id stays the same.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+            Dim spanish = extractor.IdUniqueComputer()
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.Equal(spanish, extractor.IdUniqueComputer())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

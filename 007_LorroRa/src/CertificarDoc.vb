@@ -346,7 +346,10 @@ Public Class CertificarDoc
             contenidoEncriptado.Decode(flujoEntrada)
             ' Only the first recipient is tried. Messages from EncriptarDatos have exactly
             ' one, and its private key must be in a store visible to the current user.
-            contenidoEncriptado.Decrypt(contenidoEncriptado.RecipientInfos.Item(0))
+            Dim almacen As New X509Store(StoreName.My, StoreLocation.CurrentUser)
+            almacen.Open(OpenFlags.ReadOnly)
+            contenidoEncriptado.Decrypt(contenidoEncriptado.RecipientInfos.Item(0), almacen.Certificates)
+            almacen.Close()
 
             flujoSalida = contenidoEncriptado.ContentInfo.Content
         Catch ex As Exception

@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.Management
 Imports System.Net.NetworkInformation
@@ -142,8 +143,8 @@ Public Class SysInfoExtractor
     ''' </summary>
     Private Function InstallationDate() As String
         Dim seconds = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion", "InstallDate", Nothing)
-        If seconds IsNot Nothing Then Return New Date(1970, 1, 1).AddSeconds(CDbl(seconds)).ToString("dd/MM/yyyy")
-        If File.Exists("/etc/machine-id") Then Return File.GetLastWriteTimeUtc("/etc/machine-id").ToString("dd/MM/yyyy")
+        If seconds IsNot Nothing Then Return New Date(1970, 1, 1).AddSeconds(CDbl(seconds)).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
+        If File.Exists("/etc/machine-id") Then Return File.GetLastWriteTimeUtc("/etc/machine-id").ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
         Return String.Empty
     End Function
 
