@@ -4,7 +4,8 @@ Imports Xunit
 Imports LorroRa
 
 ''' <summary>
-''' Certificates made in the test host's HOME (make-certificates.sh): serial 1234 valid with its key, 1235 expired.
+''' Certificates made in the test host's HOME (make-certificates.sh): serial 1234 valid with its key, 1235 expired, and
+''' a self-signed one in a file.
 ''' </summary>
 Public Class CertificatesFixture
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "Certificados" & Guid.NewGuid().ToString("N"))
@@ -76,6 +77,13 @@ Public Class CertificarDocTests
 
         ' Only a valid certificate signs: the expired one is not found.
         Assert.Equal(2, _Doc.FirmarDatos("1235", _Data, signed))
+
+        ' A signature whose signer nobody trusts is not correct.
+        Dim own As New Security.Cryptography.Pkcs.SignedCms(New Security.Cryptography.Pkcs.ContentInfo(_Data))
+        own.ComputeSignature(New Security.Cryptography.Pkcs.CmsSigner(New X509Certificate2(Path.Combine(_Certificates.Folder, "propio.pfx"), "clave")))
+        Assert.Equal(0, _Doc.VerificarFirma(own.Encode(), correct))
+        Assert.False(correct)
+        Assert.Equal(3, _Doc.ExtraerDatosFirmados(own.Encode(), content))
     End Sub
 
     <Fact>

@@ -161,6 +161,10 @@ Public Class CommanderTests
         Assert.ThrowsAny(Of ComponentModel.Win32Exception)(Function() Run("/MU"))
         Dim downloaded = Directory.GetFiles(updates, "*.exe").Single()
         Assert.Equal(File.ReadAllText(Path.Combine(_Server.Folder, "Updates", "ObmezaAgentSetup.exe")), File.ReadAllText(downloaded))
+        ' A download that fails keeps the file that was there.
+        Dim missing As New FileDownloader With {.SourcePath = New Uri(Path.Combine(_Server.Folder, "ninguno.exe")).AbsoluteUri, .DestinationPath = downloaded}
+        Assert.False(missing.DownloadFile())
+        Assert.True(File.Exists(downloaded))
 
         SeedAgentKey("2026-11-30")
         Dim result As Boolean = True

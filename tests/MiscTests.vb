@@ -12,12 +12,14 @@ Public Class Sample
     Public Property Count As Integer
     Public Property Id As Integer
     Public Property Items As New List(Of String)
+    Public Property Format As SerializeFormat
 End Class
 
 Public Class SampleCopy
     Public Property NAME As String
     Public Property Count As Integer
     Public Property Id As Integer
+    Public Property Format As SerializeFormat
 End Class
 
 Public Class SerializerTests
@@ -37,6 +39,17 @@ Public Class SerializerTests
         Assert.Equal("uno", back.Name)
         Assert.Equal(7, back.Count)
         Assert.Equal({"a", "b"}, back.Items)
+        ' The file is closed after the load.
+        File.Open(path, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+    End Sub
+
+    <Fact>
+    Public Sub SoapKeepsAnyObjectAndFilesOfOtherTypesAreRefused()
+        Dim path = IO.Path.GetTempFileName()
+        _Serializer.Serialize(path, New Hashtable From {{"usuario", "distribuidor"}}, SerializeFormat.SOAP)
+        Assert.Equal("distribuidor", _Serializer.DeSerialize(Of Hashtable)(path, SerializeFormat.SOAP)("usuario"))
+        Dim other = _Serializer.BinarySerializeToByteArray(New Uri("http://localhost/"))
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() _Serializer.BinaryDeserializeFromByteArray(Of Sample)(other))
     End Sub
 
     <Fact>
@@ -167,9 +180,10 @@ Public Class UtilsTests
 
     <Fact>
     Public Sub MappingCopiesByNameIgnoringCaseAndCanSkipTheId()
-        Dim s As New Sample With {.Name = "uno", .Count = 7, .Id = 3}
+        Dim s As New Sample With {.Name = "uno", .Count = 7, .Id = 3, .Format = SerializeFormat.SOAP}
         Dim copy = Mapping.GenericMapping(Of SampleCopy)(s)
         Assert.Equal("uno", copy.NAME)
+        Assert.Equal(SerializeFormat.SOAP, copy.Format)
         Assert.Equal(3, copy.Id)
         Dim noId = CType(Mapping.GenericMappingWhithoutID(s, New SampleCopy With {.Id = 9}), SampleCopy)
         Assert.Equal(9, noId.Id)

@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Test certificates in Mono's store under $HOME: a CA that Mono trusts, a signing and encryption certificate
-# (serial 1234, with its private key) and an expired one (serial 1235). Files stay in the folder $1.
+# (serial 1234, with its private key), an expired one (serial 1235) and a self-signed propio.pfx outside the store.
+# Files stay in the folder $1.
 set -euo pipefail
 cd "$1"
 mono_certs="$HOME/.config/.mono"
@@ -26,6 +27,8 @@ subjectKeyIdentifier = hash
 basicConstraints = CA:false
 keyUsage = critical,digitalSignature,nonRepudiation,keyEncipherment,dataEncipherment
 authorityKeyIdentifier = keyid
+[crl_ext]
+authorityKeyIdentifier = keyid:always
 CNF
 openssl req -x509 -newkey rsa:2048 -nodes -keyout ca.key -out ca.pem -subj "/CN=CA de prueba" -days 3650 \
   -config <(cat /etc/ssl/openssl.cnf ca.cnf) -extensions ca_ext 2>/dev/null
@@ -38,8 +41,17 @@ openssl ca -batch -config ca.cnf -extensions leaf_ext -cert ca.pem -keyfile ca.k
 openssl pkcs12 -export -inkey firmante.key -in firmante.pem -out firmante.pfx -passout pass:clave \
   -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1
 openssl x509 -in caducado.pem -outform der -out caducado.cer
+# A certificate that signs itself: kept out of the store and of Mono's trust.
+openssl req -x509 -newkey rsa:2048 -nodes -keyout propio.key -out propio.pem -subj "/CN=propio" -days 365 2>/dev/null
+openssl pkcs12 -export -inkey propio.key -in propio.pem -out propio.pfx -passout pass:clave \
+  -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1
 certmgr -add -c -p clave My firmante.pfx >/dev/null
 certmgr -add -c My caducado.cer >/dev/null
 ln -s My "$mono_certs/certs/MY"
 mkdir -p "$mono_certs/new-certs/Trust"
 cp ca.pem "$mono_certs/new-certs/Trust/$(openssl x509 -hash -noout -in ca.pem).0"
+# Chains (signature checks) take the CA from the Trust store and its revocation list from there too.
+openssl x509 -in ca.pem -outform der -out ca.cer
+openssl ca -gencrl -config ca.cnf -crlexts crl_ext -cert ca.pem -keyfile ca.key -crldays 3650 2>/dev/null | openssl crl -outform der -out ca.crl
+certmgr -add -c Trust ca.cer >/dev/null
+certmgr -add -crl Trust ca.crl >/dev/null

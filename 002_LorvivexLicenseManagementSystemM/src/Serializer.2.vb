@@ -33,8 +33,11 @@ Partial Public Class Serializer
         Dim list As T
         reader = New System.IO.FileStream(fileName, System.IO.FileMode.Open)
         formatter = New XmlSerializer(GetType(T))
-        list = CType(formatter.Deserialize(reader), T)
-        reader.Close()
+        Try
+            list = CType(formatter.Deserialize(reader), T)
+        Finally
+            reader.Close()
+        End Try
         XMLDeSerialize = list
 
     End Function
@@ -49,8 +52,11 @@ Partial Public Class Serializer
     Public Sub XMLSerialize(Of T)(ByVal fileName As String, ByVal obj As T) Implements ISerializer.XMLSerialize
         Dim stream As Stream = New FileStream(fileName, FileMode.Create)
         Dim XMLserializer As XMLnamespace.XmlSerializer = New XMLnamespace.XmlSerializer(obj.GetType)
-        XMLserializer.Serialize(stream, obj)
-        stream.Close()
+        Try
+            XMLserializer.Serialize(stream, obj)
+        Finally
+            stream.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -59,7 +65,7 @@ Partial Public Class Serializer
     ''' <typeparam name="T">Type of deserialize</typeparam>
     ''' <param name="fileName">Name of the file.</param>
     Public Function SoapDeserialize(Of T)(ByVal fileName As String) As T Implements ISerializer.SoapDeserialize
-        Return SoapDeserializeFromFile(fileName)
+        Return SoapDeserializeFromFile(fileName, GetType(T))
     End Function
 
 #Region "  BINARY  "
@@ -68,7 +74,9 @@ Partial Public Class Serializer
     ''' Deserialize from binary file
     ''' </summary>
     Public Function BinaryDeserialize(Of T)(ByVal fileName As String) As T Implements ISerializer.BinaryDeserialize
-        Return BinaryDeserializeFromStream(Of T)(New System.IO.FileStream(fileName, System.IO.FileMode.Open))
+        Using fs As New System.IO.FileStream(fileName, System.IO.FileMode.Open)
+            Return BinaryDeserializeFromStream(Of T)(fs)
+        End Using
     End Function
 
     ''' <summary>
@@ -84,6 +92,7 @@ Partial Public Class Serializer
     Public Function BinaryDeserializeFromStream(Of T)(ByVal fs As Stream) As T Implements ISerializer.BinaryDeserializeFromStream
         Dim result As T
         Dim binaryFormatter As BinaryFormatter = New BinaryFormatter
+        binaryFormatter.Binder = New LorvivexTypesBinder(GetType(T))
         result = DirectCast(binaryFormatter.Deserialize(fs), T)
         Return result
     End Function
@@ -124,8 +133,11 @@ Partial Public Class Serializer
     Public Sub BinarySerialize(ByVal fileName As String, ByVal obj As Object) Implements ISerializer.BinarySerialize
         Dim fs As Stream = New FileStream(fileName, FileMode.Create)
         Dim binaryFormatter As BinaryFormatter = New BinaryFormatter
-        binaryFormatter.Serialize(fs, obj)
-        fs.Close()
+        Try
+            binaryFormatter.Serialize(fs, obj)
+        Finally
+            fs.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -182,5 +194,28 @@ Partial Public Class Serializer
 #End Region
 
 #End Region
+
+    ''' <summary>
+    ''' Binds only the types that the product's binary files hold: those of the assembly of the type asked for and of
+    ''' the Lorvivex assemblies, and the generic lists and nullables that they use. Any other type is refused before it is built.
+    ''' </summary>
+    Private Class LorvivexTypesBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Private ReadOnly _AssemblyName As String
+
+        Public Sub New(ByVal type As Type)
+            _AssemblyName = type.Assembly.GetName().Name
+        End Sub
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim name As String = New System.Reflection.AssemblyName(assemblyName).Name
+            If name = _AssemblyName OrElse name.StartsWith("Lorvivex.") OrElse (name = "mscorlib" AndAlso
+                (typeName.StartsWith("System.Collections.Generic.List`1[") OrElse typeName.StartsWith("System.Nullable`1["))) Then
+                ' Nothing lets the formatter load the type as usual.
+                Return Nothing
+            End If
+            Throw New System.Runtime.Serialization.SerializationException("Tipo no admitido: " & typeName)
+        End Function
+    End Class
 
 End Class

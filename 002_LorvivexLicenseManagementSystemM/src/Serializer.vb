@@ -7,14 +7,18 @@ Partial Public Class Serializer
     ''' <summary>
     ''' Load file from hard disk
     ''' </summary>
-    Private Function SoapDeserializeFromFile(ByVal fileName As String) As Object
+    Private Function SoapDeserializeFromFile(ByVal fileName As String, ByVal type As Type) As Object
         Dim reader As System.IO.Stream
         Dim formatter As SoapFormatter
-        Dim list As ArrayList
+        Dim list As Object
         reader = New System.IO.FileStream(fileName, System.IO.FileMode.Open)
         formatter = New SoapFormatter
-        list = CType(formatter.Deserialize(reader), ArrayList)
-        reader.Close()
+        formatter.Binder = New LorvivexTypesBinder(type)
+        Try
+            list = formatter.Deserialize(reader)
+        Finally
+            reader.Close()
+        End Try
         SoapDeserializeFromFile = list
     End Function
 
@@ -31,9 +35,11 @@ Partial Public Class Serializer
         writer = New System.IO.FileStream(fileName, System.IO.FileMode.Create)
         formatter = New SoapFormatter
 
-        formatter.Serialize(writer, obj)
-
-        writer.Close()
+        Try
+            formatter.Serialize(writer, obj)
+        Finally
+            writer.Close()
+        End Try
     End Sub
 
 #End Region

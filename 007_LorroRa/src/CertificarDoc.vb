@@ -147,7 +147,7 @@ Public Class CertificarDoc
                 listadoCert = almacen.Certificates
             End If
 
-            If (almacen.Certificates.Count = 0) Then
+            If (listadoCert.Count = 0) Then
                 szEx = Excepciones(1)
 
                 Return 1
@@ -407,10 +407,10 @@ Public Class CertificarDoc
             Dim verifyMsg As New SignedCms
             verifyMsg.Decode(flujoEntrada)
 
-            ' True checks the signature only and does not build or trust the signer's chain.
+            ' False also builds the signer's chain and checks that it is trusted and in date.
             ' Malformed input also throws CryptographicException, so it is reported as an
             ' invalid signature with code 0, not as 500.
-            verifyMsg.CheckSignature(True)
+            verifyMsg.CheckSignature(False)
 
         Catch ex As CryptographicException
             'La firma no es valida
@@ -442,7 +442,7 @@ Public Class CertificarDoc
             verifyMsg.Decode(flujoEntrada)
 
             Try
-                verifyMsg.CheckSignature(True)
+                verifyMsg.CheckSignature(False)
             Catch ex As CryptographicException
                 szEx = Excepciones(3)
                 ' On a bad signature flujoSalida is left untouched and code 3 is returned.

@@ -33,6 +33,7 @@ Public Class AgentServiceChecker
                    Environment.NewLine & "Puede que no esté instalado o que Ud. No tenga los permisos adecuados para realizar la consulta"
 
         End If
+        asc.Dispose()
 
         Return "Se ha ha encontrado el Servicio Agente (ObmezaPingServer)"
     End Function
@@ -47,6 +48,7 @@ Public Class AgentServiceChecker
             Dim st As ServiceControllerStatus = sc.Status
 
         Catch ex As InvalidOperationException
+            sc.Dispose()
             Return Nothing
         End Try
 

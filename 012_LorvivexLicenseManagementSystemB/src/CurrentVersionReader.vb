@@ -15,8 +15,10 @@ Public Class CurrentVersionReader
             regKey = regKey.OpenSubKey(path, False)
 
             If Not IsNothing(regKey) Then
-                Dim value As Object = regKey.GetValue("ReleaseDate", "No se pudo leer el valor")
-                Return value.ToString
+                Using regKey
+                    Dim value As Object = regKey.GetValue("ReleaseDate", "No se pudo leer el valor")
+                    Return value.ToString
+                End Using
             End If
 
             '-----------------------------------------------------------------------------------------
@@ -24,8 +26,10 @@ Public Class CurrentVersionReader
             regKey = regKey.OpenSubKey(path, False)
 
             If Not IsNothing(regKey) Then
-                Dim value As Object = regKey.GetValue("ReleaseDate", "No se pudo leer el valor")
-                Return value.ToString
+                Using regKey
+                    Dim value As Object = regKey.GetValue("ReleaseDate", "No se pudo leer el valor")
+                    Return value.ToString
+                End Using
             End If
 
             Return String.Empty

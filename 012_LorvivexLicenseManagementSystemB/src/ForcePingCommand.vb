@@ -119,16 +119,17 @@ Public Class ForceValueRegistryWriter
         Try
             ' The key is opened writable under HKLM. It is Nothing when the key does not exist,
             ' and access errors land in the Catch.
-            Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Lorvivex\Agente de Licencias Lorvivex", True)
+            Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Lorvivex\Agente de Licencias Lorvivex", True)
 
-            If IsNothing(regKey) Then
-                sErrorMessage = "No se ha podido abrir el registro para escribir en él." & Environment.NewLine
-                sErrorMessage &= "Asegurese de que el agente está instalado, que soporta esta característica y que Ud. Cuenta con los premisos apropiados."
-                Return sErrorMessage
-            End If
+                If IsNothing(regKey) Then
+                    sErrorMessage = "No se ha podido abrir el registro para escribir en él." & Environment.NewLine
+                    sErrorMessage &= "Asegurese de que el agente está instalado, que soporta esta característica y que Ud. Cuenta con los premisos apropiados."
+                    Return sErrorMessage
+                End If
 
-            ' Stored as the string "True", not as a numeric value.
-            regKey.SetValue("Force", "True")
+                ' Stored as the string "True", not as a numeric value.
+                regKey.SetValue("Force", "True")
+            End Using
 
         Catch ex As Exception
             Return "No se pudo guardar en el registro el valor adecuado para forzar el ping." & Environment.NewLine & _

@@ -34,7 +34,9 @@ Public Class AgentVersionReader
             regKey = regKey.OpenSubKey(Path32)
 
             If Not IsNothing(regKey) Then
-                Return ExtractData(regKey)
+                Using regKey
+                    Return ExtractData(regKey)
+                End Using
             End If
 
             '-----------------------------------------------------------------------------------------
@@ -42,7 +44,9 @@ Public Class AgentVersionReader
             regKey = regKey.OpenSubKey(Path32)
 
             If Not IsNothing(regKey) Then
-                Return ExtractData(regKey)
+                Using regKey
+                    Return ExtractData(regKey)
+                End Using
             End If
 
             ' Reached only when neither view holds the key.

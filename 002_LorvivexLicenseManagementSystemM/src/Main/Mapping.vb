@@ -114,12 +114,12 @@ Public Module Mapping
             Throw New Exception("Generic Mapping: toFields is null")
         End If
 
-        For Each pi As PropertyInfo In fromFields.Where(Function(p) p.PropertyType.IsPrimitive OrElse MapeableTypes.Contains(p.PropertyType))
+        For Each pi As PropertyInfo In fromFields.Where(Function(p) p.PropertyType.IsPrimitive OrElse p.PropertyType.IsEnum OrElse MapeableTypes.Contains(p.PropertyType))
             'Comprobamos si la propiedad a mapear no está excluida
             If excludedProperties.Contains(pi.Name) Then Continue For
 
             fromField = pi
-            For Each pa As PropertyInfo In toFields.Where(Function(p) p.PropertyType.IsPrimitive OrElse MapeableTypes.Contains(p.PropertyType))
+            For Each pa As PropertyInfo In toFields.Where(Function(p) p.PropertyType.IsPrimitive OrElse p.PropertyType.IsEnum OrElse MapeableTypes.Contains(p.PropertyType))
 
                 'Comprobamos si la propiedad a mapear no está excluida
                 If excludedProperties.Contains(pa.Name) Then Continue For

@@ -34,10 +34,10 @@ Public NotInheritable Class MiscIoC
             Try
                 ' Substring(1) drops the leading ".", e.g. "C:\site\" gives
                 ' "C:\site\bin\IoC\MiscUnity.Config". The Catch also covers failures outside an
-                ' ASP.NET host.
+                ' ASP.NET host; a malformed file is reported, as in the other attempts.
                 rootRunPath = System.Web.Hosting.HostingEnvironment.ApplicationPhysicalPath + "bin" + _ConfigurationFilePath.Substring(1)
                 TryLoadSectionFromPath(rootRunPath)
-            Catch
+            Catch ex As Exception When Not TypeOf ex Is ConfigurationErrorsException
                 _Section = Nothing
             End Try
 

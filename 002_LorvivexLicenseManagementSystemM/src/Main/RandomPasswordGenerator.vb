@@ -18,7 +18,7 @@ Public Class RandomPasswordGenerator
     End Function
 
     Public Shadows Function Generate(ByVal length As Integer) As String Implements IRandomPasswordGenerator.Generate
-        Dim rnd As Random = New Random()
+        Dim rnd As Random = New CryptoRandom()
 
         Dim GenerateReturnValue As String = Generate(length, length, rnd)
 
@@ -27,7 +27,7 @@ Public Class RandomPasswordGenerator
     End Function
 
     Public Shadows Function Generate(ByVal minLength As Integer, ByVal maxLength As Integer) As String Implements IRandomPasswordGenerator.Generate
-        Dim rnd As Random = New Random()
+        Dim rnd As Random = New CryptoRandom()
 
         Dim GenerateReturnValue As String = Generate(minLength, maxLength, rnd)
 
@@ -67,7 +67,7 @@ Public Class RandomPasswordGenerator
             If top = 0 Then
                 index2 = 0
             Else
-                index2 = random.[Next](0, top)
+                index2 = random.[Next](0, top + 1)
             End If
 
             Dim index1 = arr(index2)
@@ -111,6 +111,20 @@ Public Class RandomPasswordGenerator
         Dim generateReturnValue As String = New [String](password)
         Return generateReturnValue
     End Function
+
+    ''' <summary>
+    ''' Random whose samples come from the cryptographic generator, so that no password can be foretold from the time.
+    ''' </summary>
+    Private Class CryptoRandom
+        Inherits Random
+        Private ReadOnly _Generator As New System.Security.Cryptography.RNGCryptoServiceProvider()
+
+        Protected Overrides Function Sample() As Double
+            Dim bytes(7) As Byte
+            _Generator.GetBytes(bytes)
+            Return (BitConverter.ToUInt64(bytes, 0) >> 11) / 9007199254740992.0
+        End Function
+    End Class
 
 End Class
 End Namespace
