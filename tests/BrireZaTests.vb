@@ -97,6 +97,13 @@ Public Class BrireZaTests
 
         scanner.SignPDF(pdf, Path.Combine(_Folder, "mal.pdf"), pfx, "otra")
         Assert.Equal(1, signed)
+
+        ' A certificate given without its password takes the password from Config.ini beside the program.
+        Dim config = Path.Combine(Windows.Forms.Application.StartupPath, "Config.ini")
+        File.WriteAllText(config, "[Common]" & vbCrLf & "sign=clave" & vbCrLf)
+        scanner.SignPDF(pdf, Path.Combine(_Folder, "firmado2.pdf"), pfx, "")
+        File.Delete(config)
+        Assert.Equal(2, signed)
     End Sub
 
     <Fact>

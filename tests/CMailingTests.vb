@@ -58,6 +58,8 @@ Public Class CMailingTests
         Assert.Contains("Adjuntamos la factura.", message)
         Assert.Contains(Path.GetFileName(attachment), message)
         Assert.Contains(Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("factura adjunta")), message)
+        ' The attachment's file is released once the message is sent.
+        File.Open(attachment, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
     End Sub
 
     <Fact>

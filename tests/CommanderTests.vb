@@ -56,13 +56,13 @@ End Module
 Public Class ParserTests
     <Fact>
     Public Sub ParsesCommandsAliasesOptionsAndParameters()
-        Dim commands = New Parser("ObmezaCommander.exe /DLF /ver /H -clean uno ""dos tres""", {"ObmezaCommander.exe"}).ParseCommandLine()
+        Dim commands = New Parser("ObmezaCommander.exe /DLF /ver /H -clean uno ""dos tres"" Hola", {"ObmezaCommander.exe"}).ParseCommandLine()
         Assert.Equal(3, commands.Count)
         Assert.IsType(Of DelLicenseFileCommand)(commands(0))
         Assert.IsType(Of ShowAgentVersionCommand)(commands(1))
         Assert.Equal("ver", commands(1).CommandName)
         Assert.Equal("clean", commands(2).Options.Single().OptionName)
-        Assert.Equal({"uno", "dos", "tres"}, commands(2).Options.Single().OptionParams)
+        Assert.Equal({"uno", "dos", "tres", "Hola"}, commands(2).Options.Single().OptionParams)
         Assert.Empty(New Parser("ObmezaCommander.exe", {"ObmezaCommander.exe"}).ParseCommandLine())
     End Sub
 

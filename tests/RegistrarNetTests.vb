@@ -50,4 +50,12 @@ Public Class RegistrarNetTests
     Public Sub TheGacStepReachesPublish()
         Assert.Contains(Run("/g %a.dll"), Function(line) line.Contains("NotImplementedException"))
     End Sub
+
+    <Fact>
+    Public Sub EliminarNulosCompactsControlsAcrossSeveralGaps()
+        Dim last As New Windows.Forms.Label()
+        Dim controls As Windows.Forms.Control() = {New Windows.Forms.Label(), Nothing, New Windows.Forms.Label(), Nothing, last}
+        Assert.Equal(2, registrarNet.M_Arrays.EliminarNulos(controls, New Drawing.Point(0, 20)))
+        Assert.Same(last, controls(2))
+    End Sub
 End Class

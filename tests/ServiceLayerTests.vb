@@ -145,5 +145,21 @@ Public Class ValidationAttributeTests
         Dim results As New List(Of ValidationResult)
         Validator.TryValidateObject(client, New ValidationContext(client), results, True)
         Assert.Contains(results, Function(r) r.ErrorMessage = "No es un Email Válido")
+
+        Dim value As New Global.Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.POCOClientdatavalues With {.Value = "x"}
+        ComponentModel.TypeDescriptor.AddProviderTransparent(New AssociatedMetadataTypeTypeDescriptionProvider(value.GetType()), value.GetType())
+        Assert.True(Validator.TryValidateObject(value, New ValidationContext(value), Nothing, True))
+    End Sub
+
+    <Fact>
+    Public Sub APackageSendsItsLicencesAndItsModeOverTheContract()
+        Dim package As New Global.Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.POCOPackage With {.NumLicenses = 5, .IdVersionProductmode = 3}
+        Dim serializer As New Runtime.Serialization.DataContractSerializer(package.GetType())
+        Dim wire As New IO.MemoryStream()
+        serializer.WriteObject(wire, package)
+        wire.Position = 0
+        Dim received = CType(serializer.ReadObject(wire), Global.Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.POCOPackage)
+        Assert.Equal(5, received.NumLicenses)
+        Assert.Equal(3, received.IdVersionProductmode)
     End Sub
 End Class

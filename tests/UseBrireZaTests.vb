@@ -103,4 +103,18 @@ Public Class UseBrireZaTests
         Assert.Contains("EnableEndorse=1", Ini("FJTW0400.INI"))
         Assert.Contains("DigitalEndorser=0", Ini("FJTW0400.INI"))
     End Sub
+
+    <Fact>
+    Public Sub ObtenerDEndorseTakesTheCounterOfTheIniWhoseStringMatches()
+        For Each name In Directory.GetFiles(Fjtwain, "FJTW0*.INI")
+            File.Delete(name)
+        Next
+        File.WriteAllText(Path.Combine(Fjtwain, "FJTW0400.INI"), "[Common]" & vbLf & "EndorseString=Uno" & vbLf & "DEndoCount=41" & vbLf)
+        File.WriteAllText(Path.Combine(Fjtwain, "FJTW0401.INI"), "[Common]" & vbLf & "EndorseString=Dos" & vbLf & "DEndoCount=42" & vbLf)
+        ' Whatever order the folder lists them in, each string finds its own file's counter.
+        Using form As New FrmConfigurarImprinter()
+            Assert.Equal(41L, form.ObtenerDEndorse("Uno"))
+            Assert.Equal(42L, form.ObtenerDEndorse("Dos"))
+        End Using
+    End Sub
 End Class

@@ -31,7 +31,7 @@ Public Class ComClass1
 
     Private mtwainds As String
     Private mPixelType As Integer
-    Private mResolution As Integer
+    Private mResolution As Integer = 2
     Private mFileName As String
     ''' <summary>
     ''' The hidden form hosts the AxFiScn1 scanner control, and its window handle is passed to
@@ -48,6 +48,7 @@ Public Class ComClass1
            Optional ByVal ShowUI As Boolean = False)
 
         'Add the NegotiateCapabilities handler.
+        RemoveHandler form.AxFiScn1.NegotiateCapabilities, AddressOf NegotiateCapabilities
         AddHandler form.AxFiScn1.NegotiateCapabilities, AddressOf NegotiateCapabilities
 
         'Setting the Endorser
@@ -240,7 +241,7 @@ Public Class ComClass1
         Dim PdfSignE As PdfSigner
         ' Construct PDF Signer
 
-        Dim Config As String
+        Dim Config As String = AppPath() & "\Config.ini"
 
         ' Empty input and output names fall back to fixed file names in the application startup
         ' folder.
@@ -345,7 +346,7 @@ Public Class ComClass1
 
         cadena = INIAccess.INIRead(iniFileName, "Common", "DEndoString")
         sincr = INIAccess.INIRead(iniFileName, "Common", "EndorseSync")
-        imprinter = INIAccess.INIRead(iniFileName, "Common", "EnableEndorse")
+        imprinter = Val(INIAccess.INIRead(iniFileName, "Common", "EnableEndorse"))
 
         ' An empty EndorseSync entry is reported as "0" so callers always get a value.
         If sincr = "" Then
@@ -379,6 +380,7 @@ Public Class ComClass1
 
         End If
 
+        llave.Close()
         llave = Registry.CurrentUser.OpenSubKey("Software\Fujitsu\FTIP\Filter\Endorser\Setting", True)
         Xoff = llave.GetValue("XOffset")
         Yoff = llave.GetValue("YOffset")
@@ -454,6 +456,7 @@ Public Class ComClass1
 
         ' The endorser settings are written to both the INI files and this registry key, and the
         ' string is also stored here under "String".
+        llave.Close()
         llave = Registry.CurrentUser.OpenSubKey("Software\Fujitsu\FTIP\Filter\Endorser\Setting", True)
         llave.SetValue("XOffset", CStr(Xoff), RegistryValueKind.String)
         llave.SetValue("YOffset", Yoff)

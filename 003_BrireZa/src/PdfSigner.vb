@@ -101,6 +101,7 @@ Public Class PdfSigner
                 oSignatureAppearance.Image = Image.GetInstance(sSigImageFile)
                 sigImageWidth = oImageBitmap.Width
                 sigImageHeight = oImageBitmap.Height
+                oImageBitmap.Dispose()
             End If
 
             If bSignatureStamp Then

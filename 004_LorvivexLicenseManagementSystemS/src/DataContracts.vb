@@ -197,7 +197,7 @@ Public Class POCOClientdatavalues
     Class POCOClientdatavaluesMetaData
         Property Id As Integer
         Property IdLicenseClientConfig As Integer
-        Property IConfigDataTag As Integer
+        Property IdConfigDataTag As Integer
         Property Value As String
     End Class
 

@@ -48,7 +48,7 @@ Public Class POCOClients
         ''' </summary>
         <StringLength(9, MinimumLength:=9, ErrorMessage:="El CIF debe tener 9 dígitos exactamente"),
         Required(ErrorMessage:="El CIF es obligatorio"),
-        Remote("CifExists", "Clients", "Nombre de usuario no disponible", HttpMethod:="POST", AdditionalFields:="Id")>
+        Remote("CifExists", "Clients", ErrorMessage:="Nombre de usuario no disponible", HttpMethod:="POST", AdditionalFields:="Id")>
         Public Property CIF As String
         <Required(ErrorMessage:="El nombre es obligatorio")>
         Public Property Name As String

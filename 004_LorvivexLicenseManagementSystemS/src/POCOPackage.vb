@@ -4,9 +4,8 @@ Imports System.Runtime.Serialization
 Imports Lorvivex.LicenseManagementSystem.ServiceLayerContract.Main
 
 ''' <summary>
-''' The class is both Serializable and a DataContract. The DataContract serializer sends only
-''' DataMember properties, while binary serialization writes every private field, including
-''' those below that have no DataMember.
+''' The class is both Serializable and a DataContract. The DataContract serializer sends the
+''' DataMember properties, while binary serialization writes every private field.
 ''' </summary>
 <DataContract()> _
 <Serializable()> _
@@ -151,10 +150,7 @@ Public Class POCOPackage
         End Set
     End Property
 
-    ''' <summary>
-    ''' This has no DataMember, so over WCF it arrives as 0 regardless of the sender's value.
-    ''' </summary>
-    <DisplayName("Id Version-Productmode")> _
+    <DataMember()> <DisplayName("Id Version-Productmode")> _
     Public Property IdVersionProductmode() As Integer
         Get
             Return _IdVersionProductmode
@@ -164,10 +160,7 @@ Public Class POCOPackage
         End Set
     End Property
 
-    ''' <summary>
-    ''' Like IdVersionProductmode, this is not in the data contract, so a WCF receiver sees 0.
-    ''' </summary>
-    <DisplayName("Número de Licencias")> _
+    <DataMember()> <DisplayName("Número de Licencias")> _
     Public Property NumLicenses() As Integer
         Get
             Return _NumLicenses

@@ -177,6 +177,12 @@ Public Class CMailing
             Return True
         Catch ex As Exception
             m_UltimaExcepcion = ex.ToString
+        Finally
+            ' Releases the message and its attachment's file.
+            If MMensaje IsNot Nothing Then
+                MMensaje.Attachments.Dispose()
+                MMensaje.Dispose()
+            End If
         End Try
         Return False
     End Function

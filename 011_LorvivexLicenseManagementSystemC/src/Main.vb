@@ -33,8 +33,8 @@ Public Class Parser
 
     Private Function ParseSingleCommand(ByVal flatCommand As String) As BaseCommand
         Dim parts As String() = flatCommand.Split(New Char() {" "c})
-        ' Removes the command name so that splitting on "-" yields only its options.
-        flatCommand = flatCommand.Replace(parts(0), String.Empty)
+        ' Removes the leading command name so that splitting on "-" yields only its options.
+        flatCommand = flatCommand.Substring(parts(0).Length)
         ' An unknown name gets a command that carries it, so that its validation reports it.
         Dim myCOmmand As BaseCommand = If(CommandFactory.GetCommand(parts(0)), CommandFactory.GetCommand("Help"))
         myCOmmand.CommandName = parts(0)

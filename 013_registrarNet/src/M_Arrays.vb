@@ -28,6 +28,7 @@ Public Module M_Arrays
             Return Array.Length - (Correccion + 1)
 
         End If
+        Return -1
 
     End Function
     ''' <summary>
@@ -45,7 +46,7 @@ Public Module M_Arrays
 
             Correccion = 0
             For i As Integer = 0 To Array.Length - 1
-                If Inicia = True Then
+                If Inicia = True AndAlso Array(i) IsNot Nothing Then
                     aux = Array(i).Location
                     Array(i).Location = Posicion
                     Posicion = aux
@@ -61,6 +62,7 @@ Public Module M_Arrays
             Return Array.Length - (Correccion + 1)
 
         End If
+        Return -1
 
     End Function
 
@@ -198,7 +200,7 @@ Public Module M_Arrays
 
         'Llamada a la sobrecarga pasándole "true" para la sobreescritura
         'o sea, que siempre sobreescribe por defecto :-)
-        CopiarDirectorio(rutaRaiz, rutaDestino, True)
+        Return CopiarDirectorio(rutaRaiz, rutaDestino, True)
 
     End Function
 
@@ -212,7 +214,7 @@ Public Module M_Arrays
         As Boolean
 
         'Llamada a la sobrecarga pasándole "*.*" para que se copien todos los ficheros
-        CopiarDirectorio(rutaRaiz, rutaDestino, sobreEscribir, "*.*")
+        Return CopiarDirectorio(rutaRaiz, rutaDestino, sobreEscribir, "*.*")
 
     End Function
 
@@ -260,6 +262,7 @@ Public Module M_Arrays
                 sobreEscribir, _
                 patron)
         Next
+        Return True
 
     End Function
 

@@ -22,15 +22,14 @@ Module Principal
         For Each c As String In args
             Select Case c.ToLower.Trim
                 Case "/g", "-g", "/gac", "-gac"
-                    ' Switches are combined by addition, so each should appear once. Repeating /g
-                    ' adds 1 twice and gives 2, which the checks below read as REGASM.
-                    metodos += EMetodos.GAC
+                    ' Switches are combined with Or, so repeating one changes nothing.
+                    metodos = metodos Or EMetodos.GAC
                 Case "/r", "-r", "-regasm", "/regasm"
-                    metodos += EMetodos.REGASM
+                    metodos = metodos Or EMetodos.REGASM
                 Case "/gu", "-gu", "/gacu", "-gacu"
-                    metodos += EMetodos.GACU
+                    metodos = metodos Or EMetodos.GACU
                 Case "/ru", "-ru", "-regasmu", "/regasmu"
-                    metodos += EMetodos.REGASMU
+                    metodos = metodos Or EMetodos.REGASMU
                 Case Else
                     ' Any argument that is not a known switch is taken as a file path.
                     ReDim Preserve rutasArchivos(m)
@@ -86,6 +85,7 @@ Module Principal
                             miProceso.Start()
                             ' Waiting here means only one RegAsm process runs at a time.
                             miProceso.WaitForExit()
+                            miProceso.Dispose()
                         Catch ex As Exception
                             Console.WriteLine(ex.Message)
                         End Try
@@ -105,6 +105,7 @@ Module Principal
                             miProceso.StartInfo.FileName = IO.Path.Combine(regAsm, "RegAsm.exe")
                             miProceso.Start()
                             miProceso.WaitForExit()
+                            miProceso.Dispose()
                         Catch ex As Exception
                             Console.WriteLine(ex.Message)
                         End Try

@@ -121,10 +121,10 @@ Module BasApiChmNET
         'Presentar el tópico de ayuda solicitado
         sts = HtmlHelp(hWnd, sRutaHtmlHelp, HH_COMMAND.HH_help_context, contenido)
 
-        ' A zero result means no help window was opened. The file is then opened through Shell,
-        ' which shows its default page rather than the topic, and False is still returned.
+        ' A zero result means no help window was opened. The file is then opened with the program
+        ' that shows it, at its default page rather than the topic, and False is still returned.
         If sts = 0 Then
-            Call Shell(sRutaHtmlHelp, vbMaximizedFocus)
+            Process.Start(New ProcessStartInfo(sRutaHtmlHelp) With {.WindowStyle = ProcessWindowStyle.Maximized})
         Else
             bRet = True
 

@@ -94,6 +94,7 @@ Public Class ClsObmezaUseBrireZa
                 bDevolver = FrmImprinter.vactivadoant
             End If
             strmensajeerror = FrmImprinter.strmenserror
+            FrmImprinter.Dispose()
         Catch ex As Exception
             strmensajeerror = ex.Message
         End Try

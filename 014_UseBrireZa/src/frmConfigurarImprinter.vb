@@ -492,6 +492,7 @@ Public Class FrmConfigurarImprinter
         RemoveHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
         RemoveHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
         fjscan = Nothing
+        DeshabilitarImprinter = (DialogResult = Windows.Forms.DialogResult.OK)
     End Function
     ''' <summary>
     ''' Returns every FJTW0*.INI file whose last-write day equals the newest day found. Returns
@@ -616,10 +617,10 @@ Public Class FrmConfigurarImprinter
                 ' copied, which is used to cut the space-padded buffer down to the text read.
                 ObtenerDEndorse = GetPrivateProfileString("Common", "EndorseString", "", sCadena, MAX_PATH, sRutaIni)
                 sCadena = sCadena.Substring(0, CInt(ObtenerDEndorse))
-                ' A matching EndorseString takes that file's DEndoCount, but the loop goes on and
-                ' later files can overwrite it.
+                ' The first file whose EndorseString matches gives its DEndoCount.
                 If sCadena = strCadena Then
                     ObtenerDEndorse = GetPrivateProfileInt("Common", "DEndoCount", -1, sRutaIni)
+                    Exit Function
                 End If
             Next
             ' This is reached with 0 only when the last value assigned in the loop was 0; then the
