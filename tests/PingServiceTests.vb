@@ -92,6 +92,12 @@ Public Class PingServiceTests
         File.WriteAllText(_Server.DataFile, "no data")
         Assert.False(controller.DoWork(NewConfig("Inicial")))
         Assert.Equal("Inicial", controller.LoadConfiguration()._CurrentProfile._ProfileName)
+
+        ' A configuration that can't be saved, here because its file is held open, is a failure too.
+        _Server.Reset()
+        Using File.Open(_SharedConfig, FileMode.Open, FileAccess.Read, FileShare.None)
+            Assert.False(controller.DoWork(NewConfig("Inicial")))
+        End Using
     End Sub
 
     <Fact>
@@ -102,6 +108,14 @@ Public Class PingServiceTests
         Dim output = Captured(Sub() Call New CommandsExecuter().ExecuteCommands(actions))
         Assert.False(File.Exists(client))
         Assert.Contains(New SysInfoExtractor().IdUniqueComputer(), output)
+
+        ' A command that fails doesn't stop the next one, and its failure is reported: here the update, whose
+        ' downloaded installer is no program.
+        SeedAgentKey("2026-06-01")
+        File.WriteAllText(client, "x")
+        Dim failing = {"MU", "DCF"}.Select(Function(c) New Proxy.ServiceLayerContract.Contracts.AgentServiceAction With {._ActionCommand = c}).ToList()
+        Assert.ThrowsAny(Of ComponentModel.Win32Exception)(Sub() Captured(Sub() Call New CommandsExecuter().ExecuteCommands(failing)))
+        Assert.False(File.Exists(client))
     End Sub
 
     <Fact>

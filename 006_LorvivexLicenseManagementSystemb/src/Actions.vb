@@ -81,13 +81,14 @@ Public Class Actions
 
     End Function
 
-    Public Sub SaveNewConfiguration(Configurationclass As AgentServiceConfiguration)
-
+    Public Function SaveNewConfiguration(Configurationclass As AgentServiceConfiguration) As Boolean
+        ' False when a configuration file that exists could not be rewritten.
+        Dim saved As Boolean = True
         For Each configurationFile In _ConfigurationPathFileList
-            SaveNewConfigurationToPath(configurationFile, Configurationclass)
+            If Not SaveNewConfigurationToPath(configurationFile, Configurationclass) AndAlso File.Exists(configurationFile) Then saved = False
         Next
-        Return
-    End Sub
+        Return saved
+    End Function
 
     Private Function SaveNewConfigurationToPath(ByVal Path As String, Configurationclass As AgentServiceConfiguration) As Boolean
         If Not File.Exists(Path) Then Return False
@@ -100,9 +101,10 @@ Public Class Actions
             Dim ConfigurationByteArray As Byte() = _Serializer.BinarySerializeToByteArray(AgentConfig)
             Dim testingDecryptor As New Misc.TripleDes(Key, IV)
             Dim encryptedByteArray As Byte() = testingDecryptor.Encrypt(ConfigurationByteArray)
-            Dim outStream As New FileStream(Path, FileMode.Create)
-            outStream.Write(encryptedByteArray, 0, encryptedByteArray.Length)
-            outStream.Close()
+            Using outStream As New FileStream(Path, FileMode.Create)
+                outStream.Write(encryptedByteArray, 0, encryptedByteArray.Length)
+                outStream.Close()
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -163,12 +165,13 @@ Public Class Actions
         Dim retval() As Byte
         Dim size As Long = fileInfo.Length
 
-        Dim inStream As New FileStream(path, FileMode.Open, FileAccess.Read)
-        Dim binReader As New BinaryReader(inStream)
-        retval = binReader.ReadBytes(CInt(size))
+        Using inStream As New FileStream(path, FileMode.Open, FileAccess.Read)
+            Dim binReader As New BinaryReader(inStream)
+            retval = binReader.ReadBytes(CInt(size))
 
-        binReader.Close()
-        inStream.Close()
+            binReader.Close()
+            inStream.Close()
+        End Using
         Return retval
     End Function
 

@@ -29,6 +29,7 @@ Public Class AgentUpdater
         Dim PathCommander As String = GetPathOfntnCommander()
         If String.IsNullOrEmpty(PathCommander) Then
             LogToFile("C:\temp\logwindowsservice.txt", "Problema al actualizar: No se puede localizar el commander")
+            Exit Sub
         End If
 
         Dim bResult As Boolean
@@ -46,6 +47,9 @@ Public Class AgentUpdater
                                             IntPtr.Zero, Nothing, startInfo, procInfo)
         If (Not bResult) Then
             LogToFile("C:\temp\logwindowsservice.txt", "Problema al crear el proceso" & PathCommander & " /MU")
+        Else
+            WindowsApi.CloseHandle(procInfo.hProcess)
+            WindowsApi.CloseHandle(procInfo.hThread)
         End If
 
         If hToken <> IntPtr.Zero Then
@@ -59,12 +63,16 @@ Public Class AgentUpdater
             Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
             reg = reg.OpenSubKey("Software\Lorvivex\Agente de Licencias Lorvivex")
             If Not IsNothing(reg) Then
-                Return reg.GetValue("PathCommander", "No se pudo leer el valor") & "ObmezaCommander.exe"
+                Using reg
+                    Return reg.GetValue("PathCommander", "No se pudo leer el valor") & "ObmezaCommander.exe"
+                End Using
             Else
                 reg = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry32)
                 reg = reg.OpenSubKey("Software\Lorvivex\Agente de Licencias Lorvivex")
                 If Not IsNothing(reg) Then
-                    Return reg.GetValue("PathCommander", "No se pudo leer el valor") & "ObmezaCommander.exe"
+                    Using reg
+                        Return reg.GetValue("PathCommander", "No se pudo leer el valor") & "ObmezaCommander.exe"
+                    End Using
                 Else
                     Return "No existen datos sobre el producto en el registro"
                 End If

@@ -55,8 +55,9 @@ Public Class Controller
 
             ProcessNewConfiguration(newConfiguration)
             ' The configuration is saved only after its commands ran; if ExecuteCommands throws,
-            ' the old configuration stays stored and DoWork reports False.
-            Actions.SaveNewConfiguration(newConfiguration)
+            ' the old configuration stays stored and DoWork reports False, as it does when the
+            ' new one can't be saved.
+            If Not Actions.SaveNewConfiguration(newConfiguration) Then returnVal = False
         Catch
             returnVal = False
         End Try

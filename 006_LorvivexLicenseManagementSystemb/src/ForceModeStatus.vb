@@ -8,14 +8,18 @@ Public Class ForceModeStatus
             Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
             reg = reg.OpenSubKey(subKeyStr)
             If Not IsNothing(reg) Then
-                Dim result As Object = reg.GetValue("Force", "False")
-                Return CBool(result.ToString())
+                Using reg
+                    Dim result As Object = reg.GetValue("Force", "False")
+                    Return CBool(result.ToString())
+                End Using
             Else
                 reg = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry32)
                 reg = reg.OpenSubKey(subKeyStr)
                 If Not IsNothing(reg) Then
-                    Dim result As Object = reg.GetValue("Force", "False")
-                    Return CBool(result.ToString())
+                    Using reg
+                        Dim result As Object = reg.GetValue("Force", "False")
+                        Return CBool(result.ToString())
+                    End Using
                 Else
                     Return False
                 End If
@@ -33,11 +37,13 @@ Public Class ForceModeStatus
             reg = reg.OpenSubKey(subKeyStr, True)
             If Not IsNothing(reg) Then
                 reg.SetValue("Force", "False")
+                reg.Close()
             Else
                 reg = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry32)
                 reg = reg.OpenSubKey(subKeyStr, True)
                 If Not IsNothing(reg) Then
                     reg.SetValue("Force", "False")
+                    reg.Close()
                 End If
             End If
         Catch ex As Exception

@@ -32,11 +32,13 @@ Imports Microsoft.Win32
 
         If Not IsNothing(ckey) Then
             SetValue(ckey)
+            ckey.Close()
         Else
             ckey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry32)
             ckey = ckey.OpenSubKey("SYSTEM\CurrentControlSet\Services\ObmezaPingServer", True)
             If Not IsNothing(ckey) Then
                 SetValue(ckey)
+                ckey.Close()
             End If
         End If
 
