@@ -196,8 +196,9 @@ Partial Public Class Serializer
 #End Region
 
     ''' <summary>
-    ''' Binds only the types that the product's binary files hold: those of the assembly of the type asked for and of
-    ''' the Lorvivex assemblies, and the generic lists and nullables that they use. Any other type is refused before it is built.
+    ''' Binds only the types that the product's files hold: those of the assembly of the type asked for and of the
+    ''' Lorvivex assemblies, and the generic lists and nullables that they use. Any other type is refused before it is
+    ''' built.
     ''' </summary>
     Private Class LorvivexTypesBinder
         Inherits System.Runtime.Serialization.SerializationBinder
