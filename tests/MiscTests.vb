@@ -193,7 +193,7 @@ Public Class UtilsTests
 
     <Fact>
     Public Sub CsvHasTheDisplayNamesThenARowPerItem()
-        Dim exporter As New CvsExporter(Of Sample)({"Name", "Count"})
+        Dim exporter As New CsvExporter(Of Sample)({"Name", "Count"})
         Dim csv = exporter.ToCSV({New Sample With {.Name = "uno", .Count = 1}, New Sample With {.Name = "dos", .Count = 2}}).ToString()
         Assert.Equal({"Nombre;Cantidad", "uno;1", "dos;2"}, csv.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
     End Sub

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 Namespace Main
-Public Class CvsExporter(Of T)
+Public Class CsvExporter(Of T)
     Public Property Headers As IEnumerable(Of String)
 
     Public Sub New()
