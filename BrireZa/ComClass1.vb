@@ -212,25 +212,25 @@ Public Class ComClass1
     ''' codes already have eight hex digits, for example -1 gives "0xFFFFFFFF".
     ''' </summary>
     Private Function HexString(ByRef ErrorCode As Integer) As String
-        Dim aa = Hex$(ErrorCode)
-        If Len(aa) = 1 Then
-            aa = "0x0000000" & aa
-        ElseIf Len(aa) = 2 Then
-            aa = "0x000000" & aa
-        ElseIf Len(aa) = 3 Then
-            aa = "0x00000" & aa
-        ElseIf Len(aa) = 4 Then
-            aa = "0x0000" & aa
-        ElseIf Len(aa) = 5 Then
-            aa = "0x000" & aa
-        ElseIf Len(aa) = 6 Then
-            aa = "0x00" & aa
-        ElseIf Len(aa) = 7 Then
-            aa = "0x0" & aa
+        Dim hexCode = Hex$(ErrorCode)
+        If Len(hexCode) = 1 Then
+            hexCode = "0x0000000" & hexCode
+        ElseIf Len(hexCode) = 2 Then
+            hexCode = "0x000000" & hexCode
+        ElseIf Len(hexCode) = 3 Then
+            hexCode = "0x00000" & hexCode
+        ElseIf Len(hexCode) = 4 Then
+            hexCode = "0x0000" & hexCode
+        ElseIf Len(hexCode) = 5 Then
+            hexCode = "0x000" & hexCode
+        ElseIf Len(hexCode) = 6 Then
+            hexCode = "0x00" & hexCode
+        ElseIf Len(hexCode) = 7 Then
+            hexCode = "0x0" & hexCode
         Else
-            aa = "0x" & aa
+            hexCode = "0x" & hexCode
         End If
-        Return aa
+        Return hexCode
     End Function
 
     Public Sub SignPDF(Optional ByVal FileNameIn As String = "", _
@@ -238,7 +238,7 @@ Public Class ComClass1
                                Optional ByVal CertificatePath As String = "", _
                                Optional ByVal CertificatePassword As String = "")
 
-        Dim PdfSignE As PdfSigner
+        Dim signer As PdfSigner
         ' Construct PDF Signer
 
         Dim Config As String = AppPath() & "\Config.ini"
@@ -278,8 +278,8 @@ Public Class ComClass1
 
         ' Signing happens only after all paths and the password are resolved. DocumentoFirmado is
         ' raised only when the signature was made.
-        PdfSignE = New PdfSigner(CertificatePath, CertificatePassword, meta)
-        If PdfSignE.SignPdf(FileNameIn, FileNameOut) Then RaiseEvent DocumentoFirmado()
+        signer = New PdfSigner(CertificatePath, CertificatePassword, meta)
+        If signer.SignPdf(FileNameIn, FileNameOut) Then RaiseEvent DocumentoFirmado()
 
     End Sub
 
@@ -503,14 +503,14 @@ Public Class ComClass1
                          ByVal Units As Long, Optional ByVal sincr As Integer = 0)
 
         Dim Scanner As String
-        Dim vop As String
+        Dim endorseString As String
 
 
         Scanner = INIAccess.INIRead(spath, "Common", "ImageScanner")
 
         If Len(Scanner) > 0 Then
-            vop = INIAccess.INIRead(spath, Scanner, "EndorseString")
-            If Len(vop) > 0 Then
+            endorseString = INIAccess.INIRead(spath, Scanner, "EndorseString")
+            If Len(endorseString) > 0 Then
                 INIAccess.INIWrite(spath, Scanner, "EndorseString", cadena)
                 If sincr = "1" Then
                     INIAccess.INIWrite(spath, Scanner, "EndorseSync", "1")
