@@ -65,13 +65,13 @@ Public Class Actions
     Private Function LoadConfigurationFromPath(ByVal Path As String) As AgentServiceConfiguration
         If Not File.Exists(Path) Then Return Nothing
         Try
-            Dim hSandler As Misc.IHashCalculator = New Misc.Main.HashCalculator
+            Dim hashCalculator As Misc.IHashCalculator = New Misc.Main.HashCalculator
             Dim utf8 As New UTF8Encoding
             Dim IV As Byte() = {&H8, &H7, &H6, &H5, &H4, &H3, &H2, &H1}
-            Dim Key As Byte() = utf8.GetBytes((hSandler.getMD5Hash("YOUR_CONFIG_PASSPHRASE").Substring(0, 24)))
+            Dim Key As Byte() = utf8.GetBytes((hashCalculator.getMD5Hash("YOUR_CONFIG_PASSPHRASE").Substring(0, 24)))
             Dim encryptedByteArray As Byte() = LoadByteArrayfromFile(Path)
-            Dim testingDecryptor As New Misc.TripleDes(Key, IV)
-            Dim ConfigurationByteArray As Byte() = testingDecryptor.Decrypt(encryptedByteArray)
+            Dim tripleDes As New Misc.TripleDes(Key, IV)
+            Dim ConfigurationByteArray As Byte() = tripleDes.Decrypt(encryptedByteArray)
             Dim agentConfig As ServiceLayerContract.AgentServiceConfiguration = _Serializer.BinaryDeserializeFromByteArray(Of ServiceLayerContract.AgentServiceConfiguration)(ConfigurationByteArray)
             Dim AgentConfigProxy As AgentServiceConfiguration = TransformConfigToProxyConfig(agentConfig)
             Return AgentConfigProxy
@@ -94,13 +94,13 @@ Public Class Actions
         If Not File.Exists(Path) Then Return False
         Try
             Dim AgentConfig As ServiceLayerContract.AgentServiceConfiguration = TransfromProxyConfigToConfig(Configurationclass)
-            Dim hSandler As Misc.IHashCalculator = New Misc.Main.HashCalculator
+            Dim hashCalculator As Misc.IHashCalculator = New Misc.Main.HashCalculator
             Dim utf8 As New UTF8Encoding
             Dim IV As Byte() = {&H8, &H7, &H6, &H5, &H4, &H3, &H2, &H1}
-            Dim Key As Byte() = utf8.GetBytes((hSandler.getMD5Hash("YOUR_CONFIG_PASSPHRASE").Substring(0, 24)))
+            Dim Key As Byte() = utf8.GetBytes((hashCalculator.getMD5Hash("YOUR_CONFIG_PASSPHRASE").Substring(0, 24)))
             Dim ConfigurationByteArray As Byte() = _Serializer.BinarySerializeToByteArray(AgentConfig)
-            Dim testingDecryptor As New Misc.TripleDes(Key, IV)
-            Dim encryptedByteArray As Byte() = testingDecryptor.Encrypt(ConfigurationByteArray)
+            Dim tripleDes As New Misc.TripleDes(Key, IV)
+            Dim encryptedByteArray As Byte() = tripleDes.Encrypt(ConfigurationByteArray)
             Using outStream As New FileStream(Path, FileMode.Create)
                 outStream.Write(encryptedByteArray, 0, encryptedByteArray.Length)
                 outStream.Close()
@@ -114,8 +114,8 @@ Public Class Actions
 
     Private Function TransformConfigToProxyConfig(ByVal AgentConfigNotProxy As ServiceLayerContract.AgentServiceConfiguration) As AgentServiceConfiguration
 
-        Dim retAgentCoNfig As New AgentServiceConfiguration
-        With retAgentCoNfig
+        Dim retAgentConfig As New AgentServiceConfiguration
+        With retAgentConfig
             ._AutoClose = AgentConfigNotProxy.AutoClose
             ._DoLog = AgentConfigNotProxy.DoLog
             ._EndInterval = AgentConfigNotProxy.EndInterval
@@ -135,13 +135,13 @@ Public Class Actions
             Next
             ._CurrentProfile._RequiredInformation = listTempSysinfo.ToArray
         End With
-        Return retAgentCoNfig
+        Return retAgentConfig
     End Function
 
     Private Function TransfromProxyConfigToConfig(ByVal AgentConfig As AgentServiceConfiguration) As ServiceLayerContract.AgentServiceConfiguration
 
-        Dim retAgentCoNfig As New ServiceLayerContract.AgentServiceConfiguration
-        With retAgentCoNfig
+        Dim retAgentConfig As New ServiceLayerContract.AgentServiceConfiguration
+        With retAgentConfig
             .AutoClose = AgentConfig._AutoClose
             .DoLog = AgentConfig._DoLog
             .EndInterval = AgentConfig._EndInterval
@@ -157,7 +157,7 @@ Public Class Actions
                 .CurrentProfile.RequiredInformation.Add(CType(info, Misc.SysInfoEnum))
             Next
         End With
-        Return retAgentCoNfig
+        Return retAgentConfig
     End Function
 
     Private Function LoadByteArrayFromFile(ByVal path As String) As Byte()
