@@ -21,7 +21,7 @@ Public Class CertificarDoc
     ''' </summary>
     Private Delegate Function _TipoConSerie(ByVal numSerie As String, ByVal Entrada As Byte(), ByRef Salida As Byte()) As Integer
     Private Delegate Function _TipoSinSerie(ByVal Entrada As Byte(), ByRef Salida As Byte()) As Integer
-    Private Delegate Function _TipoVerifcar(ByVal Entrada As Byte(), ByRef Salida As Boolean) As Integer
+    Private Delegate Function _TipoVerificar(ByVal Entrada As Byte(), ByRef Salida As Boolean) As Integer
     ''' <summary>
     ''' This holds the text of the last failure only. Success never clears it, so UltimoError
     ''' can return a message from an earlier call.
@@ -363,8 +363,8 @@ Public Class CertificarDoc
 
     Function DesEncriptarDatos(ByVal flujoEntrada As System.IO.Stream, ByRef flujoSalida As System.IO.Stream) As Integer
 
-        ' The two Nothing arguments skip numSerie and funcion, so the delegate lands in
-        ' funcion2.
+        ' The two Nothing arguments skip numSerie and funcionConSerie, so the delegate lands in
+        ' funcionSinSerie.
         Return convertirFlujoABytes(flujoEntrada, flujoSalida, Nothing, Nothing, New _TipoSinSerie(AddressOf DesEncriptarDatos))
     End Function
 
@@ -431,7 +431,7 @@ Public Class CertificarDoc
         ' The output stream is Nothing, but nothing is written to it because the verify path
         ' never sets flujoBytesSalida. Correcta flows back through the optional ByRef
         ' parameter.
-        Return convertirFlujoABytes(flujoEntrada, Nothing, Nothing, Nothing, Nothing, Correcta, New _TipoVerifcar(AddressOf VerificarFirma))
+        Return convertirFlujoABytes(flujoEntrada, Nothing, Nothing, Nothing, Nothing, Correcta, New _TipoVerificar(AddressOf VerificarFirma))
     End Function
 
 
@@ -507,16 +507,16 @@ Public Class CertificarDoc
     End Function
 
     ''' <summary>
-    ''' Exactly one of funcion, funcion2 or funcion3 is expected, and they are tried in that
+    ''' Exactly one of funcionConSerie, funcionSinSerie or funcionVerificar is expected, and they are tried in that
     ''' order. The result is an integer code despite the Object return type.
     ''' </summary>
     Private Function convertirFlujoABytes(ByVal flujoEntrada As IO.Stream, _
                             ByRef flujosalida As IO.Stream, _
                             Optional ByVal numSerie As String = Nothing, _
-                            Optional ByVal funcion As _TipoConSerie = Nothing, _
-                            Optional ByVal funcion2 As _TipoSinSerie = Nothing, _
+                            Optional ByVal funcionConSerie As _TipoConSerie = Nothing, _
+                            Optional ByVal funcionSinSerie As _TipoSinSerie = Nothing, _
                             Optional ByRef bCorreccion As Boolean = False, _
-                            Optional ByVal funcion3 As _TipoVerifcar = Nothing) As Object
+                            Optional ByVal funcionVerificar As _TipoVerificar = Nothing) As Object
 
         Dim flujoBytesEntrada As Byte()
         Dim flujoBytesSalida As Byte()
@@ -540,12 +540,12 @@ Public Class CertificarDoc
             Loop
 
             Dim i As Integer
-            If Not funcion Is Nothing Then
-                i = funcion.Invoke(numSerie, flujoBytesEntrada, flujoBytesSalida)
-            ElseIf (Not funcion2 Is Nothing) Then
-                i = funcion2.Invoke(flujoBytesEntrada, flujoBytesSalida)
+            If Not funcionConSerie Is Nothing Then
+                i = funcionConSerie.Invoke(numSerie, flujoBytesEntrada, flujoBytesSalida)
+            ElseIf (Not funcionSinSerie Is Nothing) Then
+                i = funcionSinSerie.Invoke(flujoBytesEntrada, flujoBytesSalida)
             Else
-                i = funcion3.Invoke(flujoBytesEntrada, bCorreccion)
+                i = funcionVerificar.Invoke(flujoBytesEntrada, bCorreccion)
             End If
 
             ' Error codes are passed through before anything is written, so the output stream
