@@ -5,16 +5,16 @@ Public Class AgentWrapper20
     ''' <summary>
     ''' Must match the agent's registered COM ProgID, or CreateObject fails.
     ''' </summary>
-    Private Property _objectPath As String = "Lorvivex.LicenseManagementSystem.ZaldaRen.Main.Agent"
+    Private Property _ProgId As String = "Lorvivex.LicenseManagementSystem.ZaldaRen.Main.Agent"
 
     Public Function InvokeFunction(ByVal FunctionName As String, ByRef params() As String) As Object
         ' Each call creates a new agent, so no agent state carries over between calls.
-        Dim obj As Object = CreateObject(_objectPath)
+        Dim obj As Object = CreateObject(_ProgId)
         Return obj.InvokeFunction(FunctionName, params)
     End Function
 
     Public Function ImplementedFunctions() As String()
-        Dim obj As Object = CreateObject(_objectPath)
+        Dim obj As Object = CreateObject(_ProgId)
         Return obj.ImplementedFunctions()
     End Function
 
