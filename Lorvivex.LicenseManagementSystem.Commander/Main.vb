@@ -36,17 +36,17 @@ Public Class Parser
         ' Removes the leading command name so that splitting on "-" yields only its options.
         flatCommand = flatCommand.Substring(parts(0).Length)
         ' An unknown name gets a command that carries it, so that its validation reports it.
-        Dim myCOmmand As BaseCommand = If(CommandFactory.GetCommand(parts(0)), CommandFactory.GetCommand("Help"))
-        myCOmmand.CommandName = parts(0)
+        Dim myCommand As BaseCommand = If(CommandFactory.GetCommand(parts(0)), CommandFactory.GetCommand("Help"))
+        myCommand.CommandName = parts(0)
         Dim rawOptions As String() = flatCommand.Split(New Char() {"-"c})
 
         For Each rawOption As String In rawOptions
             If String.IsNullOrEmpty(rawOption.Trim()) Then Continue For
             Dim myOption As CommandOption = ParseSingleOption(rawOption)
-            myCOmmand.Options.Add(myOption)
+            myCommand.Options.Add(myOption)
         Next
 
-        Return myCOmmand
+        Return myCommand
     End Function
 
     Private Function ParseSingleOption(ByVal flatOption As String) As CommandOption
