@@ -34,12 +34,12 @@ Public MustInherit Class BaseCommand
             End If
         Next
         'Validamos cada opcion por separado
-        For Each Command In Me.Options
-            Dim Temp As String
-            Temp = Command.Validate
-            If Temp <> String.Empty Then
-                Response = "La opción " & Command.OptionName & " No es correcta, se ha encontrado el siguiente problema" & Environment.NewLine
-                Response += vbTab & " -" & Temp
+        For Each [Option] In Me.Options
+            Dim optionError As String
+            optionError = [Option].Validate
+            If optionError <> String.Empty Then
+                Response = "La opción " & [Option].OptionName & " No es correcta, se ha encontrado el siguiente problema" & Environment.NewLine
+                Response += vbTab & " -" & optionError
                 Return Response
             End If
 

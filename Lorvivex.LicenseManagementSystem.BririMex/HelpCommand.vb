@@ -43,8 +43,8 @@ Friend Class HelpCommand
     End Function
 
     Private Sub DrawHeader()
-        Dim consoleRectangle1 As New ConsoleRectangle(50, 2, New Point(3, 3), ConsoleColor.Blue)
-        consoleRectangle1.Draw()
+        Dim rectangle As New ConsoleRectangle(50, 2, New Point(3, 3), ConsoleColor.Blue)
+        rectangle.Draw()
 
         ' Draw leaves the cursor on row 8, the line under the bottom border of a box whose inner
         ' rows are 4 to 6. Subtracting 3 gives row 5, the middle one. Column 7 leaves two blanks
