@@ -33,13 +33,13 @@ Public Module M_Arrays
     End Function
     ''' <summary>
     ''' Same compaction for controls. After the first null, each moved control takes the location
-    ''' held in Posicion and passes its old one on, so posicionIncial should be where the first gap
+    ''' held in Posicion and passes its old one on, so posicionInicial should be where the first gap
     ''' was.
     ''' </summary>
-    Public Function EliminarNulos(ByRef Array As Windows.Forms.Control(), ByVal posicionIncial As System.Drawing.Point) As Integer
+    Public Function EliminarNulos(ByRef Array As Windows.Forms.Control(), ByVal posicionInicial As System.Drawing.Point) As Integer
 
         If Not Array Is Nothing Then
-            Dim Posicion As Drawing.Point = posicionIncial
+            Dim Posicion As Drawing.Point = posicionInicial
             Dim aux As Drawing.Point
             Dim Correccion As Integer
             Dim Inicia As Boolean
