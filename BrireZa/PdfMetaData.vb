@@ -18,7 +18,7 @@ Public Class PdfMetaData
     End Sub
     Public Property Author() As String
         Get
-            Return CType(info.Item("Author"), String)
+            Return info.Item("Author")
         End Get
         Set(ByVal value As String)
             If info.ContainsKey("Author") Then info.Item("Author") = value Else info.Add("Author", value)
@@ -26,7 +26,7 @@ Public Class PdfMetaData
     End Property
     Public Property Title() As String
         Get
-            Return CType(info.Item("Title"), String)
+            Return info.Item("Title")
         End Get
         Set(ByVal value As String)
             If info.ContainsKey("Title") Then info.Item("Title") = value Else info.Add("Title", value)
@@ -34,7 +34,7 @@ Public Class PdfMetaData
     End Property
     Public Property Subject() As String
         Get
-            Return CType(info.Item("Subject"), String)
+            Return info.Item("Subject")
         End Get
         Set(ByVal value As String)
             If info.ContainsKey("Subject") Then info.Item("Subject") = value Else info.Add("Subject", value)
@@ -42,7 +42,7 @@ Public Class PdfMetaData
     End Property
     Public Property Keywords() As String
         Get
-            Return CType(info.Item("Keywords"), String)
+            Return info.Item("Keywords")
         End Get
         Set(ByVal value As String)
             If info.ContainsKey("Keywords") Then info.Item("Keywords") = value Else info.Add("Keywords", value)
@@ -50,7 +50,7 @@ Public Class PdfMetaData
     End Property
     Public Property Producer() As String
         Get
-            Return CType(info.Item("Producer"), String)
+            Return info.Item("Producer")
         End Get
         Set(ByVal value As String)
             If info.ContainsKey("Producer") Then info.Item("Producer") = value Else info.Add("Producer", value)
@@ -58,7 +58,7 @@ Public Class PdfMetaData
     End Property
     Public Property Creator() As String
         Get
-            Return CType(info.Item("Creator"), String)
+            Return info.Item("Creator")
         End Get
         Set(ByVal value As String)
             If info.ContainsKey("Creator") Then info.Item("Creator") = value Else info.Add("Creator", value)
