@@ -129,7 +129,7 @@ Public Class FrmConfigurarImprinter
         ' A scan runs here only when the imprinter was on when the dialog loaded and both boxes
         ' are now cleared.
         If vactivadoantImpr And vdigit = 0 And viacepta = 0 Then
-            fjscan.Scan(0, txt_String.Text, CInt(1), cboEndorserCountDirection.SelectedIndex, CInt(txt_InitCount.Text), cboEndorserCountStep.SelectedIndex, 1)
+            fjscan.Scan(0, txt_String.Text, 1, cboEndorserCountDirection.SelectedIndex, CInt(txt_InitCount.Text), cboEndorserCountStep.SelectedIndex, 1)
         End If
         fjscan = Nothing
         Me.Close()
@@ -382,7 +382,7 @@ Public Class FrmConfigurarImprinter
                     ' after Scan stores the raw template again, so the saved setting keeps %IdExp
                     ' and %NomDoc for the next document.
                     fjscan.writeData(twainds, sDREStringACept, iDREIncrementarDespues, iDREIncrementarAntes, CLng(sDRECportada), CLng(vDREOffsetY), sDREOffsetX, iDREIncrementarStep, iDREIncrementarDir, iDREUnit, "1")
-                    fjscan.Scan(bescaneado, sDREStringACept, CInt(1), CInt(iDREIncrementarDir), CInt(sDREOffsetX), CInt(iDREIncrementarStep), vmostrartwain)
+                    fjscan.Scan(bescaneado, sDREStringACept, 1, CInt(iDREIncrementarDir), CInt(sDREOffsetX), CInt(iDREIncrementarStep), vmostrartwain)
                     fjscan.writeData(twainds, sDREString, iDREIncrementarDespues, iDREIncrementarAntes, CLng(sDRECportada), CLng(vDREOffsetY), sDREOffsetX, iDREIncrementarStep, iDREIncrementarDir, iDREUnit, "1")
                     ' This is reached only after both writes and the scan have returned without
                     ' throwing.
@@ -465,7 +465,7 @@ Public Class FrmConfigurarImprinter
                     vnprimerconteo = iDREIncrementarAntes
                     sArchivoIni = Me.strArchIni
                     ires = WritePrivateProfileString(sSeccion, vnsegundoconteo, vnprimerconteo, sArchivoIni)
-                    fjscan.writeData(twainds, sDREString, CInt(0), CInt(0), CLng(sDRECportada), CLng(vDREOffsetY), sDREOffsetX, iDREIncrementarStep, iDREIncrementarDir, iDREUnit, sMostrarTwain)
+                    fjscan.writeData(twainds, sDREString, 0, 0, CLng(sDRECportada), CLng(vDREOffsetY), sDREOffsetX, iDREIncrementarStep, iDREIncrementarDir, iDREUnit, sMostrarTwain)
                 Else
                     vnsegundoconteo = "EndorserAnt"
                     sSeccion = "Imprinter"
