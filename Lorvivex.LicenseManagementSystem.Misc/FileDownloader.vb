@@ -5,7 +5,7 @@ Public Class FileDownloader
     ''' Declared As Object, so Credentials and DownloadFile are late-bound and any member mismatch
     ''' shows only at run time.
     ''' </summary>
-    Private WithEvents _WebClient As Object
+    Private WithEvents _WebClient As WebClient
 
     Public Property DestFilePath As String
     Public Property URL As String

@@ -43,9 +43,7 @@ Public Module Mapping
     ''' <param name="fromObject">Objeto a mapear</param>
     ''' ''' <returns>Devuelve el objeto resultado del tipo T cuyos campos se han rellenado con los valores de fromObject</returns>
     Public Function GenericMappingWhithoutID(fromObject As Object, ToObject As Object) As Object
-        Dim localFromObject = fromObject
-        Dim localToObject = ToObject
-        CopyProperties(localFromObject, localToObject, New List(Of String)({"Id"}))
+        CopyProperties(fromObject, ToObject, New List(Of String)({"Id"}))
         Return ToObject
     End Function
 

@@ -10,8 +10,8 @@ Namespace Main
 ''' </summary>
 Public NotInheritable Class MiscIoC
     Public Shared Container As UnityContainer
-    Private ReadOnly _ConfigurationFilePath As String = ".\IoC\MiscUnity.Config".ToCharArray()
-    Private ReadOnly _SecundaryConfigurationFilePath As String = ".\MiscUnity.Config".ToCharArray()
+    Private ReadOnly _ConfigurationFilePath As String = ".\IoC\MiscUnity.Config"
+    Private ReadOnly _SecondaryConfigurationFilePath As String = ".\MiscUnity.Config"
     Private _Map As New ExeConfigurationFileMap()
     Private _Config As System.Configuration.Configuration
     Private _Section As UnityConfigurationSection = New UnityConfigurationSection()
@@ -44,7 +44,7 @@ Public NotInheritable Class MiscIoC
         End If
 
         If _Section Is Nothing Then
-            TryLoadSectionFromPath(_SecundaryConfigurationFilePath)
+            TryLoadSectionFromPath(_SecondaryConfigurationFilePath)
         End If
 
         If _Section Is Nothing Then
@@ -71,8 +71,8 @@ Public NotInheritable Class MiscIoC
         If _Section Is Nothing Then
             ' The message lists the tried paths, each after the marker 1, 2 or 3. By this point
             ' APPPath holds the CommonApplicationData attempt.
-            Dim sol As String = "1" + rootRunPath + "2" + APPPath + "3" + System.IO.Path.GetFullPath(_SecundaryConfigurationFilePath)
-            Throw New System.IO.FileNotFoundException(sol)
+            Dim message As String = "1" + rootRunPath + "2" + APPPath + "3" + System.IO.Path.GetFullPath(_SecondaryConfigurationFilePath)
+            Throw New System.IO.FileNotFoundException(message)
         End If
 
         Dim Container = New UnityContainer()
