@@ -42,14 +42,14 @@ Public Class Controller
 
     Public Function DoWork(config As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.AgentServiceConfiguration) As Boolean
 
-        Dim ws As New ServiceFactory
+        Dim factory As New ServiceFactory
         Dim newConfiguration As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.AgentServiceConfiguration
         Dim myCurrentInfo As ServiceProxy.Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.Ping
         Dim returnVal As Boolean = True
         Dim webservice As IMasterLicensesWebservice = Nothing
         Try
             myCurrentInfo = GetActualPingInformation(config)
-            webservice = ws.CreateMasterLicensesWebservice()
+            webservice = factory.CreateMasterLicensesWebservice()
 
             newConfiguration = webservice.Ping(myCurrentInfo)
 
@@ -64,7 +64,7 @@ Public Class Controller
 
         ' Runs whether or not the ping succeeded; webservice is still Nothing here when the proxy
         ' could not be created.
-        ws.CloseAndDispose(webservice)
+        factory.CloseAndDispose(webservice)
 
         Try
             ' The update attempt runs even after a failed ping; DoWork returns False when either failed.
