@@ -3,7 +3,7 @@ Imports System.EnterpriseServices.Internal
 
 Module Principal
 
-#Region "Declaraci_n de funciones y procedimientos"
+#Region "Declaración de funciones y procedimientos"
 
     ''' <summary>
     ''' Each value is a separate bit, so several switches can be combined and tested with And.
