@@ -184,16 +184,16 @@ Public Class CertificarDoc
     End Function
 
     Function ExisteCertificado(ByVal numSerie As String, ByRef bExiste As Boolean) As Integer
-        Dim Almacen As Object
-        Dim maCert As Object
+        Dim Almacen As X509Store
+        Dim certificados As X509Certificate2Collection
         Try
             Almacen = New X509Store
             Almacen.Open(OpenFlags.ReadOnly)
 
             ' Because validOnly is False, expired or untrusted certificates still count as
             ' existing here, although BuscarCertificado would not return them.
-            maCert = Almacen.Certificates.Find(X509FindType.FindBySerialNumber, numSerie, False)
-            bExiste = maCert.Count > 0
+            certificados = Almacen.Certificates.Find(X509FindType.FindBySerialNumber, numSerie, False)
+            bExiste = certificados.Count > 0
         Catch ex As Exception
             szEx = ex.Message
 
