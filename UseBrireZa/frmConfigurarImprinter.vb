@@ -57,7 +57,7 @@ Public Class FrmConfigurarImprinter
         strmenserror = "Por favor compruebe que el escáner está conectado y en funcionamiento"
         DialogResult = Windows.Forms.DialogResult.No
     End Sub
-    Private Sub FujitsuiniNoenonctrado(ByVal spath As Object)
+    Private Sub FujitsuIniNoEncontrado(ByVal spath As Object)
         MsgBox("Archivo de configuración fujitsu no encontrado" & vbCr & spath.ToString)
         strmenserror = "Archivo de configuración fujitsu no encontrado"
         DialogResult = Windows.Forms.DialogResult.No
@@ -72,7 +72,7 @@ Public Class FrmConfigurarImprinter
     End Sub
     Private Sub btn_Write_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Write.Click
         ' This is a fresh instance and CheckScan is not called, so twainds must already hold the
-        ' source name found in Form1_Load.
+        ' source name found in frmConfigurarImprinter_Load.
         fjscan = New BrireZa.ComClass1
         Dim vdigit, viacepta As Integer
         Dim sDRECportada, sArg, sArgintro, sArgDirectorio, strArchIni As String
@@ -93,7 +93,7 @@ Public Class FrmConfigurarImprinter
         strArchIni = Me.strArchIni
         sArg = "Digitalizacion"
         sArgintro = "ModoImagen"
-        ' This is stored as a list index, not a value. Form1_Load assigns it back to
+        ' This is stored as a list index, not a value. frmConfigurarImprinter_Load assigns it back to
         ' SelectedIndex, so a stored value outside -1 to 2 throws there. With no selection, -1 is
         ' written.
         sArgDirectorio = CbModoImagen.SelectedIndex.ToString
@@ -135,7 +135,7 @@ Public Class FrmConfigurarImprinter
         Me.Close()
 
     End Sub
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmConfigurarImprinter_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Dim sDREString As String
         Dim sDRECportada, vDREOffsetY As String
@@ -153,7 +153,7 @@ Public Class FrmConfigurarImprinter
             AddHandler fjscan.EscanerCompleted, AddressOf EscaneoCompleto
             AddHandler fjscan.Escanernoconectado, AddressOf Escanernoconectado
             AddHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
-            AddHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
+            AddHandler fjscan.FileNotExist, AddressOf FujitsuIniNoEncontrado
             With ComboBox1
                 .Items.Add(" ")
                 .Items.Add("IdExpediente DigiGen")
@@ -224,7 +224,7 @@ Public Class FrmConfigurarImprinter
                 RemoveHandler fjscan.EscanerCompleted, AddressOf EscaneoCompleto
                 RemoveHandler fjscan.Escanernoconectado, AddressOf Escanernoconectado
                 RemoveHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
-                RemoveHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
+                RemoveHandler fjscan.FileNotExist, AddressOf FujitsuIniNoEncontrado
                 fjscan = Nothing
                 Me.Close()
                 Exit Sub
@@ -277,7 +277,7 @@ Public Class FrmConfigurarImprinter
         RemoveHandler fjscan.EscanerCompleted, AddressOf EscaneoCompleto
         RemoveHandler fjscan.Escanernoconectado, AddressOf Escanernoconectado
         RemoveHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
-        RemoveHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
+        RemoveHandler fjscan.FileNotExist, AddressOf FujitsuIniNoEncontrado
         fjscan = Nothing
     End Sub
     ''' <summary>
@@ -312,7 +312,7 @@ Public Class FrmConfigurarImprinter
             AddHandler fjscan.EscanerCompleted, AddressOf EscaneoCompleto
             AddHandler fjscan.Escanernoconectado, AddressOf Escanernoconectado
             AddHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
-            AddHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
+            AddHandler fjscan.FileNotExist, AddressOf FujitsuIniNoEncontrado
 
             sDREString = ""
             iDREIncrementarDespues = 0
@@ -397,7 +397,7 @@ Public Class FrmConfigurarImprinter
         RemoveHandler fjscan.EscanerCompleted, AddressOf EscaneoCompleto
         RemoveHandler fjscan.Escanernoconectado, AddressOf Escanernoconectado
         RemoveHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
-        RemoveHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
+        RemoveHandler fjscan.FileNotExist, AddressOf FujitsuIniNoEncontrado
         fjscan = Nothing
     End Function
     'Function almacena imprinterini
@@ -435,7 +435,7 @@ Public Class FrmConfigurarImprinter
             AddHandler fjscan.EscanerCompleted, AddressOf EscaneoCompleto
             AddHandler fjscan.Escanernoconectado, AddressOf Escanernoconectado
             AddHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
-            AddHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
+            AddHandler fjscan.FileNotExist, AddressOf FujitsuIniNoEncontrado
             sDREString = ""
             iDREIncrementarDespues = 0
             sDRECportada = 0
@@ -490,7 +490,7 @@ Public Class FrmConfigurarImprinter
         RemoveHandler fjscan.EscanerCompleted, AddressOf EscaneoCompleto
         RemoveHandler fjscan.Escanernoconectado, AddressOf Escanernoconectado
         RemoveHandler fjscan.EscanerNoSoportado, AddressOf Escanernosoportado
-        RemoveHandler fjscan.FileNotExist, AddressOf FujitsuiniNoenonctrado
+        RemoveHandler fjscan.FileNotExist, AddressOf FujitsuIniNoEncontrado
         fjscan = Nothing
         DeshabilitarImprinter = (DialogResult = Windows.Forms.DialogResult.OK)
     End Function
