@@ -5,7 +5,6 @@ Imports System.Drawing
 ''' Width and Height.
 ''' </summary>
 Public Class ConsoleRectangle
-    ' Fields
     Private _Location As Point
     Private _Width As Int32
     Private _Height As Int32

@@ -3,11 +3,11 @@ Imports Lorvivex.LicenseManagementSystem.ServiceProxy
 Public Class WSNewVersionChecker
     Private Property _CurrentVersionReader As New CurrentVersionReader
     Public Function CheckNewVersion() As Boolean
-        Dim CurrentDate As String
-        Dim LastDate As Date
+        Dim CurrentReleaseDateText As String
+        Dim CurrentReleaseDate As Date
         Dim LastAgentUpdate As Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.POCOAgentupdates
 
-        CurrentDate = _CurrentVersionReader.ReadReleaseDate
+        CurrentReleaseDateText = _CurrentVersionReader.ReadReleaseDate
 
         Try
             LastAgentUpdate = GetPocoAgentUpdate()
@@ -20,11 +20,11 @@ Public Class WSNewVersionChecker
             Return False
         End If
 
-        If Not String.IsNullOrEmpty(CurrentDate) Then
-            If Not Date.TryParse(CurrentDate, LastDate) Then
+        If Not String.IsNullOrEmpty(CurrentReleaseDateText) Then
+            If Not Date.TryParse(CurrentReleaseDateText, CurrentReleaseDate) Then
                 Return False
             Else
-                If LastDate >= LastAgentUpdate.LaunchDate Then
+                If CurrentReleaseDate >= LastAgentUpdate.LaunchDate Then
                     'La actual es mas reciente o igual a la última liberada
                     Return False
                 End If
@@ -33,8 +33,8 @@ Public Class WSNewVersionChecker
         Return True
     End Function
     Public Function PrintNewVersionInfo() As Boolean
-        Dim CurrentDate As String
-        Dim LastDate As Date
+        Dim CurrentReleaseDateText As String
+        Dim CurrentReleaseDate As Date
         Dim LastAgentUpdate As Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.POCOAgentupdates
 
 
@@ -49,15 +49,15 @@ Public Class WSNewVersionChecker
             Console.WriteLine("No existe una nueva versión para el agente de licencias de Lorvivex")
             Return False
         End If
-        CurrentDate = _CurrentVersionReader.ReadReleaseDate
-        If Not String.IsNullOrEmpty(CurrentDate) Then
-            If Not Date.TryParse(CurrentDate, LastDate) Then
+        CurrentReleaseDateText = _CurrentVersionReader.ReadReleaseDate
+        If Not String.IsNullOrEmpty(CurrentReleaseDateText) Then
+            If Not Date.TryParse(CurrentReleaseDateText, CurrentReleaseDate) Then
                 Console.WriteLine("No se pudo comprobar la versión actual del agente")
                 Return False
             Else
-                If LastDate >= LastAgentUpdate.LaunchDate Then
+                If CurrentReleaseDate >= LastAgentUpdate.LaunchDate Then
                     Console.WriteLine("Su versión del agente está actualizada")
-                    Console.WriteLine("La versión actual del agente fué lanzada el " & LastDate)
+                    Console.WriteLine("La versión actual del agente fué lanzada el " & CurrentReleaseDate)
                     Console.WriteLine("La Última versión disponible es del " & LastAgentUpdate.LaunchDate)
                     Return False
                 End If
@@ -87,11 +87,11 @@ Public Class WSNewVersionChecker
 
     End Function
     Public Function GetNewVersionData() As Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.POCOAgentupdates
-        Dim CurrentDate As String
-        Dim LastDate As Date
+        Dim CurrentReleaseDateText As String
+        Dim CurrentReleaseDate As Date
         Dim LastAgentUpdate As Lorvivex.LicenseManagementSystem.ServiceLayerContract.Contracts.POCOAgentupdates
 
-        CurrentDate = _CurrentVersionReader.ReadReleaseDate()
+        CurrentReleaseDateText = _CurrentVersionReader.ReadReleaseDate()
 
         Try
             LastAgentUpdate = GetPocoAgentUpdate()
@@ -104,11 +104,11 @@ Public Class WSNewVersionChecker
             Return Nothing
         End If
 
-        If Not String.IsNullOrEmpty(CurrentDate) Then
-            If Not Date.TryParse(CurrentDate, LastDate) Then
+        If Not String.IsNullOrEmpty(CurrentReleaseDateText) Then
+            If Not Date.TryParse(CurrentReleaseDateText, CurrentReleaseDate) Then
                 Return Nothing
             Else
-                If LastDate >= LastAgentUpdate.LaunchDate Then
+                If CurrentReleaseDate >= LastAgentUpdate.LaunchDate Then
                     'La actual es mas reciente o igual a la última liberada
                     Return Nothing
                 End If
