@@ -507,8 +507,8 @@ Public Class CertificarDoc
     End Function
 
     ''' <summary>
-    ''' Exactly one of funcionConSerie, funcionSinSerie or funcionVerificar is expected, and they are tried in that
-    ''' order. The result is an integer code despite the Object return type.
+    ''' Exactly one of funcionConSerie, funcionSinSerie or funcionVerificar is expected, and they
+    ''' are tried in that order. The result is an integer code despite the Object return type.
     ''' </summary>
     Private Function convertirFlujoABytes(ByVal flujoEntrada As IO.Stream, _
                             ByRef flujosalida As IO.Stream, _
